@@ -117,3 +117,15 @@ Module RegKey
         End Try
     End Sub
 End Module
+
+Namespace Win32
+    ''' <summary>
+    ''' The predefined registry keys, with the values of RegKey's constants.
+    ''' </summary>
+    Public Enum RegistryHKEY
+        HKEY_CLASSES_ROOT = RegKey.HKEY_CLASSES_ROOT
+        HKEY_CURRENT_USER = RegKey.HKEY_CURRENT_USER
+        HKEY_LOCAL_MACHINE = RegKey.HKEY_LOCAL_MACHINE
+        HKEY_USERS = RegKey.HKEY_USERS
+    End Enum
+End Namespace

@@ -76,6 +76,16 @@ Namespace PTReport
         Private DefaultCells() As CellStruct
         Private DefaultCellsValue() As Object
 
+        Friend Enum ExcelChartReportTypes
+            VariableReport = ReportTypes.NoneCopy
+            FixedReport = ReportTypes.Copy
+        End Enum
+
+        Friend Enum ExcelChartFillOrders
+            Row = FillOrders.ByRows
+            Column = FillOrders.ByColumns
+        End Enum
+
         Public Sub New()
             Initialize()
         End Sub

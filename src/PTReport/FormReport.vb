@@ -24,6 +24,10 @@ Namespace PTReport
             Dim ZColor As Integer
         End Structure
 
+        Friend Enum FormReportTypes
+            FixedReport = XlsType.ReportType_Fix
+        End Enum
+
 		Friend Sub New()
             Call Initialize()
 		End Sub

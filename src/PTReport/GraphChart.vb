@@ -59,6 +59,16 @@ Namespace PTReport
             IsSameCopyRange = True
         End Sub
 
+        Friend Enum MSGraphChartReportTypes
+            VariableReport = ReportTypes.Detail
+            FixedReport = ReportTypes.Summary
+        End Enum
+
+        Friend Enum MSGraphChartFillOrders
+            Row = FillOrders.ByRow
+            Column = FillOrders.ByColumn
+        End Enum
+
         Friend Enum FillMethods
             All = 1
             Field = 2

@@ -1234,7 +1234,7 @@ Loop1:
 
             ExecuteChart = False
 
-            Dim shpChart As Microsoft.Office.Interop.PowerPoint.OLEFormat = Nothing
+            Dim shpChart As Object = Nothing
             Dim iTargetChart As Short
 
             Try

@@ -21,6 +21,14 @@ Class PrfFile
         Public Password As String
         Public ConString As String
         Public Provider As Short
+
+        Friend Enum DataSourceTypeEnum
+            ODBC = PTReport.Provider.ODBCProvider
+            OLEDB = PTReport.Provider.OleDB
+            SQLClient = PTReport.Provider.SqlClient
+            OracleClient = PTReport.Provider.OracleClient
+            AS400 = 4
+        End Enum
     End Structure
 
     Public Structure ParameterStruct

@@ -69,6 +69,28 @@ Public MustInherit Class ReportBase
         DeleteSlide = 3
     End Enum
 
+    Friend Enum FillOrders
+        ByRow = 0
+        ByRows = 0
+        ByColumn = 1
+        ByColumns = 1
+    End Enum
+
+    ''' <summary>
+    ''' Copy (charts) and Summary (MSGraph) are the fixed report, which keeps its template range;
+    ''' NoneCopy and Detail are the variable report, whose range grows with the records.
+    ''' </summary>
+    Friend Enum ReportTypes
+        NoneCopy = XlsType.ReportType_Var
+        Copy = XlsType.ReportType_Fix
+        Detail = XlsType.ReportType_Var
+        Summary = XlsType.ReportType_Fix
+    End Enum
+
+    Friend Enum PageBreaks
+        None = 0
+    End Enum
+
 #End Region
 
 #Region "Class Member"

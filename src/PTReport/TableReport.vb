@@ -74,6 +74,16 @@ Friend Class TableReport
     Private RecordCountInPage As Integer    '(l)  The number of records in the current page
 
 
+    Friend Enum TableReportTypes
+        VariableReport = XlsType.ReportType_Var
+        FixedReport = XlsType.ReportType_Fix
+    End Enum
+
+    Friend Enum TableReportFillOrders
+        Row = FillOrders.ByRow
+        Column = FillOrders.ByColumn
+    End Enum
+
     Friend Sub New()
         Initialize()
     End Sub
