@@ -232,8 +232,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>
-        ''' An A1 address ("B2", "$B$2:C5", "3:5", "C:D", "Sheet1!B2"), or the block between two
-        ''' cells.
+        ''' An A1 address ("B2", "$B$2:C5", "3:5", "C:D", "Sheet1!B2"; "C:C:D:D" is the block that
+        ''' holds all its parts), or the block between two cells.
         ''' </summary>
         Public Function Range(ByVal Cell1 As Object, Optional ByVal Cell2 As Object = Nothing) As Range
             If Cell2 IsNot Nothing Then
@@ -245,18 +245,17 @@ Namespace Microsoft.Office.Interop.Excel
             Dim strAddress As String = CStr(Cell1).Replace("$", "").ToUpper().Trim()
             If strAddress.Contains("!") Then strAddress = strAddress.Substring(strAddress.LastIndexOf("!"c) + 1)
             Dim strParts() As String = strAddress.Split(":"c)
-            Dim objMatch1 As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strParts(0), "^([A-Z]{0,3})(\d*)$")
-            Dim objMatch2 As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strParts(strParts.Length - 1), "^([A-Z]{0,3})(\d*)$")
-            If strParts.Length > 2 OrElse Not objMatch1.Success OrElse Not objMatch2.Success OrElse strParts(0) = "" Then
-                Throw New ArgumentException("Not a valid range: """ & CStr(Cell1) & """.")
-            End If
-            Dim c1 As Integer = ColumnNumber(objMatch1.Groups(1).Value), c2 As Integer = ColumnNumber(objMatch2.Groups(1).Value)
-            Dim r1 As Integer = If(objMatch1.Groups(2).Value = "", 0, CInt(objMatch1.Groups(2).Value))
-            Dim r2 As Integer = If(objMatch2.Groups(2).Value = "", 0, CInt(objMatch2.Groups(2).Value))
-            If (c1 = 0) <> (c2 = 0) OrElse (r1 = 0) <> (r2 = 0) Then Throw New ArgumentException("Not a valid range: """ & CStr(Cell1) & """.")
-            If c1 = 0 Then c1 = 1 : c2 = MaxColumns
-            If r1 = 0 Then r1 = 1 : r2 = MaxRows
-            Return New Range(Me, Math.Min(r1, r2), Math.Min(c1, c2), Math.Max(r1, r2), Math.Max(c1, c2))
+            Dim r1 As Integer = MaxRows, c1 As Integer = MaxColumns, r2 As Integer = 1, c2 As Integer = 1
+            For Each strPart As String In strParts
+                Dim objMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strPart, "^([A-Z]{0,3})(\d{0,7})$")
+                If Not objMatch.Success OrElse strPart = "" OrElse (strParts.Length = 1 AndAlso (objMatch.Groups(1).Value = "" OrElse objMatch.Groups(2).Value = "")) Then
+                    Throw New ArgumentException("Not a valid range: """ & CStr(Cell1) & """.")
+                End If
+                Dim c As Integer = ColumnNumber(objMatch.Groups(1).Value), r As Integer = CInt(Val(objMatch.Groups(2).Value))
+                r1 = Math.Min(r1, If(r = 0, 1, r)) : r2 = Math.Max(r2, If(r = 0, MaxRows, r))
+                c1 = Math.Min(c1, If(c = 0, 1, c)) : c2 = Math.Max(c2, If(c = 0, MaxColumns, c))
+            Next
+            Return New Range(Me, r1, c1, r2, c2)
         End Function
 
         Private Shared Function ColumnNumber(ByVal strLetters As String) As Integer

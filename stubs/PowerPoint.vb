@@ -339,8 +339,14 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Return New Table(objParent, Grid.Select(Function(r) r.Select(Function(c) c.TextFrame.TextRange.Markup()).ToArray()).ToList())
         End Function
 
+        ''' <summary>
+        ''' The cell's shape, placed as if the rows and columns shared the table's size evenly.
+        ''' </summary>
         Public Function Cell(ByVal Row As Integer, ByVal Column As Integer) As Cell
-            Return New Cell(Grid(Row - 1)(Column - 1))
+            Dim objShape As Shape = Grid(Row - 1)(Column - 1)
+            objShape.Width = Parent.Width / Columns.Count : objShape.Height = Parent.Height / Rows.Count
+            objShape.Left = Parent.Left + (Column - 1) * objShape.Width : objShape.Top = Parent.Top + (Row - 1) * objShape.Height
+            Return New Cell(objShape)
         End Function
     End Class
 

@@ -506,10 +506,12 @@ Loop1:
 
             Catch ex As Exception
                 ' After an error the state is None, and every token is ignored until a line
-                ' starting with "@" restarts the header parse.
-                ParsingStatus = ParsingFlags.None
+                ' starting with "@" restarts the header parse with nothing left of this function.
                 StartUp.prf.WriteLog(StartUp.prf.LogWriter, "[" & FunctionLabel & "]    " & FunctionString, True)
                 StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Parse error in [" & FunctionLabel & "].", ex.Message)
+                Initialize()
+                ReDim GroupString(0 To MaxGroupsCount - 1)
+                ReDim GroupRangeString(0 To MaxGroupsCount - 1)
             End Try
 
         End Sub

@@ -58,8 +58,8 @@ Public MustInherit Class ReportBase
     Public Structure ImageFormatStruct
         Dim Type As Integer
         Dim Stretch As Boolean
-        Dim Width As Single 'Inch
-        Dim Height As Single 'Inch
+        Dim Width As Single 'Point
+        Dim Height As Single 'Point
     End Structure
 
     Friend Enum NoDataActions
@@ -329,7 +329,7 @@ Public MustInherit Class ReportBase
         IndexInFields = -1
         Try
             For i = 0 To dataReader.FieldCount - 1
-                If StrComp(CStr(dataReader.Item(i).Name), strTarget, CType(intCompare, CompareMethod)) = 0 Then
+                If StrComp(dataReader.GetName(i), strTarget, CType(intCompare, CompareMethod)) = 0 Then
                     IndexInFields = i
                     Exit For
                 End If
@@ -465,12 +465,13 @@ Public MustInherit Class ReportBase
                         If Left(strWord, 1) = "W" Then
                             strWidth = Mid(strWord, 2)
                             If IsNumeric(strWidth) Then
-                                ifImageField.Width = CSng(strWidth)
+                                ' Sizes are kept in points, as AddPicture takes them.
+                                ifImageField.Width = CSng(strWidth) * 72
                             End If
                         ElseIf Left(strWord, 1) = "H" Then
                             strWidth = Mid(strWord, 2)
                             If IsNumeric(strWidth) Then
-                                ifImageField.Height = CSng(strWidth)
+                                ifImageField.Height = CSng(strWidth) * 72
                             End If
                         End If
                 End Select

@@ -1084,7 +1084,7 @@ Friend Class TableReport
                         End If
                     Case NoDataActions.DeleteTable
                         Table.Parent.Delete()
-                    Case Else 'DeleteSlide
+                    Case NoDataActions.DeleteSlide
                         ' The slide reference is cleared after deletion, so later code must not
                         ' use prf.Slide.
                         prf.Slide.Delete()
