@@ -25,7 +25,8 @@ Friend Module Harness
     ''' Returns what was written to standard output; strLog gets the log file.
     ''' </summary>
     Friend Function RunReport(ByVal strPtr As String, ByRef strLog As String, Optional ByVal strValues() As String = Nothing,
-                              Optional ByVal strFolder As String = Nothing) As String
+                              Optional ByVal strFolder As String = Nothing, Optional ByVal strUser As String = Nothing,
+                              Optional ByVal strPassword As String = Nothing, Optional ByVal blnShow As Boolean = True) As String
         strFolder = If(strFolder, NewFolder())
         Dim strFile As String = Path.Combine(strFolder, "test.ptr")
         File.WriteAllText(strFile, strPtr)
@@ -33,7 +34,7 @@ Friend Module Harness
         Dim objOldOut As TextWriter = Console.Out
         StartUp.isInWinMode = False
         StartUp.isExpired = False
-        StartUp.isVisibleReport = True
+        StartUp.isVisibleReport = blnShow
         StartUp.prf = New PrfFile()
         StartUp.ptrFunction = New PRFunction()
         StartUp.prf.PrfFileName = strFile
@@ -45,6 +46,16 @@ Friend Module Harness
                 For i As Integer = 0 To If(strValues Is Nothing, -1, Math.Min(strValues.Length, StartUp.prf.Parameters.Count) - 1)
                     StartUp.prf.Parameters(i).DefaultValue = strValues(i)
                 Next
+                If strUser IsNot Nothing Then
+                    If StartUp.prf.DataSources(0).ConString = "" Then
+                        StartUp.prf.DataSources(0).User = strUser
+                        StartUp.prf.DataSources(0).Password = strPassword
+                    Else
+                        Dim objArgs() As Object = {StartUp.prf.DataSources(0).Provider, StartUp.prf.DataSources(0).ConString, strUser, strPassword}
+                        GetType(StartUp).GetMethod("SetPasswordInConnection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, objArgs)
+                        StartUp.prf.DataSources(0).ConString = CStr(objArgs(1))
+                    End If
+                End If
                 StartUp.prf.Run(sr, Nothing)
             End Using
         Finally

@@ -165,7 +165,7 @@ Class PrfFile
             bytS(intI) = bytS(ind)
             bytS(ind) = bytTemp
             bytArray(intJ) = bytArray(intJ) Xor bytS(
-                (bytS(intI) + _
+                (CInt(bytS(intI)) + _
                 bytS(ind)) _
                 Mod 256)
         Next
