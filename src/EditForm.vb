@@ -296,7 +296,7 @@ Public Class EditForm
         txtEdit.Focus()
         ' The editor gets focus first so the queued keystroke reaches it and not the menu or
         ' toolbar. SendKeys.Send delivers the keys after this handler returns.
-        SendKeys.Send("^{z}")
+        SendKeys.Send("^z")
     End Sub
     Private Sub mnuEditUndo_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditUndo.EnabledChanged
         btnUndo.Enabled = mnuEditUndo.Enabled
@@ -304,7 +304,7 @@ Public Class EditForm
 
     Private Sub mnuEditRedo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditRedo.Click, btnRedo.Click
         txtEdit.Focus()
-        SendKeys.Send("^{y}")
+        SendKeys.Send("^y")
     End Sub
     Private Sub mnuEditRedo_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditRedo.EnabledChanged
         btnRedo.Enabled = mnuEditRedo.Enabled
@@ -312,7 +312,7 @@ Public Class EditForm
 
     Private Sub mnuEditCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditCut.Click, btnCut.Click
         txtEdit.Focus()
-        SendKeys.Send("^{x}")
+        SendKeys.Send("^x")
     End Sub
     Private Sub mnuEditCut_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditCut.EnabledChanged
         btnCut.Enabled = mnuEditCut.Enabled
@@ -320,7 +320,7 @@ Public Class EditForm
 
     Private Sub mnuEditCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditCopy.Click, btnCopy.Click
         txtEdit.Focus()
-        SendKeys.Send("^{c}")
+        SendKeys.Send("^c")
     End Sub
     Private Sub mnuEditCopy_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditCopy.EnabledChanged
         btnCopy.Enabled = mnuEditCopy.Enabled
@@ -342,7 +342,7 @@ Public Class EditForm
 
     Private Sub mnuEditSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditSelectAll.Click
         txtEdit.Focus()
-        SendKeys.Send("^{a}")
+        SendKeys.Send("^a")
     End Sub
 
     Private Sub mnuEditFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditFind.Click, btnFind.Click
