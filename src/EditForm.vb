@@ -304,7 +304,8 @@ Public Class EditForm
 
     Private Sub mnuEditRedo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditRedo.Click, btnRedo.Click
         txtEdit.Focus()
-        SendKeys.Send("^y")
+        ' Called directly: Mono's text box has no Ctrl+Y.
+        txtEdit.Redo()
     End Sub
     Private Sub mnuEditRedo_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditRedo.EnabledChanged
         btnRedo.Enabled = mnuEditRedo.Enabled
@@ -328,7 +329,8 @@ Public Class EditForm
 
     Private Sub mnuEditDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditDelete.Click
         txtEdit.Focus()
-        SendKeys.Send("^{DEL}")
+        ' Deletes the selection directly: Mono's text box ignores Ctrl+Del.
+        txtEdit.SelectedText = ""
     End Sub
 
     Private Sub mnuEditPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditPaste.Click, btnPaste.Click
