@@ -18,9 +18,11 @@ Friend Class AboutForm
         AppInfo = Nothing
     End Sub
     Private Sub lblEmail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblEmail.Click
-        System.Diagnostics.Process.Start("mailto:support@velnefen.example")
+        ' Mono cannot open an address itself, so on Linux xdg-open does it for the shell.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "mailto:support@velnefen.example") Else System.Diagnostics.Process.Start("mailto:support@velnefen.example")
     End Sub
     Private Sub lblHomePage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblHomePage.Click
-        System.Diagnostics.Process.Start("http://www.velnefen.example/index.htm?ptrpt")
+        ' Mono cannot open an address itself, so on Linux xdg-open does it for the shell.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "http://www.velnefen.example/index.htm?ptrpt") Else System.Diagnostics.Process.Start("http://www.velnefen.example/index.htm?ptrpt")
     End Sub
 End Class

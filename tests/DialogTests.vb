@@ -95,6 +95,7 @@ Public Class DialogTests
             frmGoTo.Show()
             Pump()
             Assert.Equal({"(Top)", "@a", "@b", "(Bottom)"}, frmGoTo.lstFunction.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+            Assert.Equal("( 1 - 4 )", frmGoTo.lblLineCnt.Text)
             frmGoTo.txtFunction.Text = "@b"
             frmGoTo.cmdOK.PerformClick()
             Assert.Equal(frmEdit.txtEdit.GetFirstCharIndexFromLine(1), frmEdit.txtEdit.SelectionStart)
@@ -110,5 +111,224 @@ Public Class DialogTests
             Assert.Equal(frmEdit.txtEdit.GetFirstCharIndexFromLine(2), frmEdit.txtEdit.SelectionStart)
             frmMain.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationEditsFilesDataSourcesAndParametersIntoPrf()
+        Using frmMain As MainForm = NewMainForm("")
+            frmMain.mnuFileNew.PerformClick()
+            Pump()
+            Dim frmConfig As New ConfigurationForm()
+            frmConfig.Show()
+            Pump()
+            frmConfig.txtTemplateFile.Focus()
+            frmConfig.txtTemplateFile.Text = "deck.pptx"
+            frmConfig.txtLogFile.Focus()
+            Pump()
+            Assert.Equal({"report\deck.pptx", "log\deck.log"}, {frmConfig.txtReportFile.Text, frmConfig.txtLogFile.Text})
+            frmConfig.cboFileType.SelectedIndex = 1 + FileConverter.IndexInConverters(FileConverter.Converters, "PDF")
+            Assert.Equal("report\deck.pdf", frmConfig.txtReportFile.Text)
+
+            Dim objSource As Action(Of Form) = Sub(frm)
+                                                   Dim frmDS As DataSourceForm = CType(frm, DataSourceForm)
+                                                   frmDS.txtDSName.Text = "ptreport"
+                                                   frmDS.txtDSUser.Text = "ptuser"
+                                                   frmDS.txtDSPassword.Text = "ptpass"
+                                                   frmDS.cmdOK.PerformClick()
+                                               End Sub
+            frmConfig.tabConfiguration.SelectedTab = frmConfig.tabDataSource
+            Dialogs(Sub() frmConfig.cmdAddDS.PerformClick(), objAnswer:=objSource)
+            Dialogs(Sub() frmConfig.cmdAddDS.PerformClick(), objAnswer:=Sub(frm)
+                                                                           Dim frmDS As DataSourceForm = CType(frm, DataSourceForm)
+                                                                           frmDS.txtDSName.Text = "other"
+                                                                           frmDS.optConString.Checked = True
+                                                                           frmDS.txtDSConString.Text = "Data Source=db;User ID=u;Password=p"
+                                                                           frmDS.cboDataProvider.SelectedIndex = 2
+                                                                           frmDS.cmdOK.PerformClick()
+                                                                       End Sub)
+            frmConfig.lstDataSource.SelectedIndex = 0
+            Assert.StartsWith("Connect to database successfully.", Dialogs(Sub() frmConfig.cmdTestDS.PerformClick()).Single())
+            Dialogs(Sub() frmConfig.cmdModifyDS.PerformClick(), objAnswer:=Sub(frm)
+                                                                              CType(frm, DataSourceForm).txtDSPassword.Text = "wrong"
+                                                                              CType(frm, DataSourceForm).cmdOK.PerformClick()
+                                                                          End Sub)
+            Assert.StartsWith("Error!", Dialogs(Sub() frmConfig.cmdTestDS.PerformClick()).Single())
+            Dialogs(Sub() frmConfig.cmdModifyDS.PerformClick(), objAnswer:=objSource)
+            Dialogs(Sub() frmConfig.cmdAddDS.PerformClick(), objAnswer:=Sub(frm)
+                                                                           CType(frm, DataSourceForm).txtDSName.Text = "gone"
+                                                                           CType(frm, DataSourceForm).cmdOK.PerformClick()
+                                                                       End Sub)
+            Dialogs(Sub() frmConfig.cmdDeleteDS.PerformClick(), DialogResult.Yes)
+
+            frmConfig.tabConfiguration.SelectedTab = frmConfig.tabParameter
+            For Each strName As String In {"&region", "&gone"}
+                Dialogs(Sub() frmConfig.cmdAddPara.PerformClick(), objAnswer:=Sub(frm)
+                                                                                 CType(frm, ParameterForm).txtParaName.Text = strName
+                                                                                 CType(frm, ParameterForm).txtParaDefault.Text = "East"
+                                                                                 CType(frm, ParameterForm).cmdOK.PerformClick()
+                                                                             End Sub)
+            Next
+            Dialogs(Sub() frmConfig.cmdDeletePara.PerformClick(), DialogResult.Yes)
+            frmConfig.lstParameter.SelectedIndex = 0
+            Dialogs(Sub() frmConfig.cmdModifyPara.PerformClick(), objAnswer:=Sub(frm)
+                                                                                CType(frm, ParameterForm).txtParaTitle.Text = "Region"
+                                                                                CType(frm, ParameterForm).cmdOK.PerformClick()
+                                                                            End Sub)
+            frmConfig.chkEncryptPwd.Checked = True
+
+            frmConfig.tabConfiguration.SelectedTab = frmConfig.tabFile
+            frmConfig.txtLogFile.Text = "deck.pptx"
+            Assert.Equal({"Error!" & vbCrLf & "Error Info: The log file must be different from the report template file."}, Dialogs(Sub() frmConfig.cmdOK.PerformClick()))
+            frmConfig.txtLogFile.Text = "log\deck.log"
+            frmConfig.cmdOK.PerformClick()
+            With StartUp.prf
+                Assert.Equal({"deck.pptx", "report\deck.pdf", "PDF", "log\deck.log"}, {.TemplateFileName, .ReportFileName, .ReportFileType, .LogFileName})
+                Assert.Equal({"ptreport|ptuser|ptpass||0", "other|||Data Source=db;User ID=u;Password=p|2"}, .DataSources.Select(Function(d) d.Name & "|" & d.User & "|" & d.Password & "|" & d.ConString & "|" & d.Provider))
+                Assert.Equal({"&region|Region|East"}, .Parameters.Select(Function(p) p.Name & "|" & p.Title & "|" & p.DefaultValue))
+                Assert.True(.EncryptedPassword And .PrfHeadChanged)
+                .PrfHeadChanged = False
+            End With
+            frmMain.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunAsksParameterValuesRunsTheEditorsScriptAndEndStopsIt()
+        ' The run leaves the trial expired, so this window and its owners are never closed.
+        Dim frmMain As MainForm = NewMainForm(NewDefinition("@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT product FROM sales WHERE region = '&region'" & vbCrLf &
+            "@e = EXECSQL(CONNECT=nope) SELECT 1" & vbCrLf, Head & "[Parameter]" & vbCrLf & "Name1=&region" & vbCrLf & "Default1=East" & vbCrLf))
+        Dim frmEdit As EditForm = Editor(frmMain)
+        StartUp.frmRun = New RunForm() With {.Owner = frmEdit}
+        StartUp.frmRun.Show()
+        Pump()
+        StartUp.frmRun.chkDispReport.Checked = True
+        Dim swOut As New StringWriter()
+        Dim objOldOut As TextWriter = Console.Out
+        Console.SetOut(swOut)
+        Try
+            Assert.Equal({"InputParametersForm"}, Dialogs(Sub() StartUp.frmRun.cmdStart.PerformClick(), objAnswer:=Sub(frm)
+                                                                                                                   CType(frm, InputParametersForm).pnlText.Controls(0).Text = "West"
+                                                                                                                   CType(frm, InputParametersForm).cmdOK.PerformClick()
+                                                                                                               End Sub))
+        Finally
+            Console.SetOut(objOldOut)
+        End Try
+        With StartUp.frmRun
+            Assert.Equal({"Done", "2", "1"}, { .lblStatus.Text, .lblSQLsCount.Text, .lblErrorsCount.Text})
+            Assert.Contains("WHERE region = 'West'", .txtLog.Text)
+            Assert.Contains("[e]    Failure.", .txtLog.Text)
+            Assert.True(.cmdClose.Enabled And Not .cmdStart.Enabled)
+        End With
+        Assert.Contains("Plums" & vbTab & vbTab, Block(swOut.ToString(), "Sales"))
+
+        StartUp.isExpired = False
+        Dim frmRun As New RunForm() With {.Owner = frmEdit}
+        StartUp.frmRun = frmRun
+        frmEdit.txtEdit.Text = "@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT g FROM generate_series(1, 3000) g" & vbCrLf
+        frmRun.Show()
+        Pump()
+        Dim blnEnded As Boolean = False
+        Using objEnd As New Timer() With {.Interval = 20}
+            AddHandler objEnd.Tick, Sub()
+                                        If frmRun.cmdEnd.Enabled And Not blnEnded Then
+                                            blnEnded = True
+                                            frmRun.cmdEnd.PerformClick()
+                                        End If
+                                    End Sub
+            objEnd.Start()
+            Dialogs(Sub() frmRun.cmdStart.PerformClick(), DialogResult.Yes)
+        End Using
+        Assert.True(blnEnded)
+        Assert.Contains("Interrupted by user.", frmRun.txtLog.Text)
+        StartUp.prf.PrfTextChanged = False
+    End Sub
+
+    <Fact>
+    Public Sub OptionsSetTheEditorFontAndAreReadBack()
+        Using frmMain As MainForm = NewMainForm(NewDefinition(Script))
+            Dim strFont As String = Drawing.FontFamily.Families.Last().Name
+            Dim frmOptions As New OptionsForm()
+            frmOptions.Show()
+            Pump()
+            frmOptions.cboFontName.Text = strFont
+            frmOptions.cboFontSize.Text = "14"
+            frmOptions.txtDefDirectory.Text = "/tmp/reports"
+            frmOptions.txtLogEditor.Text = "/usr/bin/editor"
+            frmOptions.cmdOK.PerformClick()
+            Assert.Equal(strFont, Editor(frmMain).txtEdit.Font.Name)
+            Assert.Equal(14, CInt(Editor(frmMain).txtEdit.Font.SizeInPoints))
+            frmMain.Close()
+        End Using
+        Using frmOptions As New OptionsForm()
+            frmOptions.Show()
+            Pump()
+            Assert.Equal({Drawing.FontFamily.Families.Last().Name, "14", "/tmp/reports", "/usr/bin/editor"},
+                         {frmOptions.cboFontName.Text, frmOptions.cboFontSize.Text, frmOptions.txtDefDirectory.Text, frmOptions.txtLogEditor.Text})
+            frmOptions.cmdCancel.PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TipsShowAtStartAndTheirCheckBoxIsSaved()
+        Dim strTips() As String = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ptips.txt"))
+        SetOption("ShowTips", 1)
+        Dim frmTip As TipForm = Nothing
+        Dim frmMain As MainForm = Nothing
+        Assert.Equal({"TipForm"}, Dialogs(Sub()
+                                              frmMain = New MainForm("")
+                                              frmMain.Show()
+                                              Pump()
+                                          End Sub, objAnswer:=Sub(frm)
+                                                                  frmTip = CType(frm, TipForm)
+                                                                  Dim intFirst As Integer = Array.IndexOf(strTips, frmTip.lblTipText.Text)
+                                                                  Assert.True(intFirst >= 0)
+                                                                  frmTip.cmdNextTip.PerformClick()
+                                                                  Assert.Equal(strTips((intFirst + 1) Mod strTips.Length), frmTip.lblTipText.Text)
+                                                                  frmTip.chkLoadTipsAtStartup.Checked = False
+                                                                  frmTip.cmdOK.PerformClick()
+                                                              End Sub))
+        Assert.Equal(0, RegKey.GetSettingNumeric(RegKey.HKEY_CURRENT_USER, OptionsKey, "ShowTips", 1))
+        frmMain.Close()
+        frmMain.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndReminderShowTheProductAndOpenAddressesThroughTheSystem()
+        Dim strFolder As String = NewFolder()
+        Dim strOpened As String = Path.Combine(strFolder, "opened.txt")
+        File.WriteAllText(Path.Combine(strFolder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> " & strOpened & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(strFolder, "xdg-open")).WaitForExit()
+        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", strFolder & ":" & strPath)
+        Try
+            Using frmAbout As New AboutForm()
+                frmAbout.Show()
+                Pump()
+                Assert.Equal({"PTReportGen", "Version 4.0.0.0", "Copyright (C) VelneFen"}, {frmAbout.lblSysName.Text, frmAbout.lblSysVer.Text, frmAbout.lblCopyright.Text})
+                For Each lblLink As Label In {frmAbout.lblEmail, frmAbout.lblHomePage}
+                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lblLink, {EventArgs.Empty})
+                Next
+                frmAbout.cmdOK.PerformClick()
+            End Using
+            StartUp.isExpired = True
+            Using frmReminder As New ReminderForm()
+                Dim intResult As DialogResult = DialogResult.None
+                Dialogs(Sub() intResult = frmReminder.ShowDialog(), objAnswer:=Sub(frm)
+                                                                                  Assert.StartsWith("Thank you for using PTReportGen!", CType(frm, ReminderForm).txtReminder.Text)
+                                                                                  CType(frm, ReminderForm).cmdBuy.PerformClick()
+                                                                                  CType(frm, ReminderForm).cmdCancel.PerformClick()
+                                                                              End Sub)
+                Assert.Equal(DialogResult.Cancel, intResult)
+                Dialogs(Sub() intResult = frmReminder.ShowDialog(), objAnswer:=Sub(frm) CType(frm, ReminderForm).cmdOK.PerformClick())
+                Assert.Equal(DialogResult.OK, intResult)
+            End Using
+            For i As Integer = 1 To 50
+                If File.Exists(strOpened) AndAlso File.ReadAllLines(strOpened).Length >= 3 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal({"mailto:support@velnefen.example", "http://www.velnefen.example/index.htm?ptrpt", "http://www.vendor.example/order.htm?ptrpt"}, File.ReadAllLines(strOpened))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+        End Try
     End Sub
 End Class

@@ -43,7 +43,8 @@ Friend Module Windows
     End Function
 
     ''' <summary>
-    ''' A main window behind the trial check, as Main starts it, with tips at start turned off.
+    ''' A main window behind the trial check, as Main starts it after loading pconv.cfg, with tips at
+    ''' start turned off.
     ''' </summary>
     Friend Function NewMainForm(ByVal strFile As String) As MainForm
         SetOption("ShowTips", 0)
@@ -51,6 +52,7 @@ Friend Module Windows
         StartUp.isExpired = False
         StartUp.prf = New PrfFile()
         StartUp.ptrFunction = New PRFunction()
+        FileConverter.LoadConverter(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pconv.cfg"), FileConverter.Converters)
         Dim frmMain As New MainForm(strFile)
         frmMain.Show()
         Pump()
