@@ -27,6 +27,13 @@ Public Class StartUpTests
     End Sub
 
     <Fact>
+    Public Sub WindowStartShowsTheReminderThenSaysExpired()
+        Assert.Equal({"ReminderForm", "The evaluation version of PTReportGen has expired. To continue using the software, you must purchase PTReportGen."},
+                     Dialogs(Sub() StartUp.Main({}), objAnswer:=Sub(frm) CType(frm, ReminderForm).cmdOK.PerformClick()))
+        Assert.Empty(Application.OpenForms.OfType(Of MainForm)())
+    End Sub
+
+    <Fact>
     Public Sub ReadFlagNeedsThePPTReportLineAndReadsItsVersion()
         Dim objPrf As New PrfFile()
         Using sr As New StreamReader(New MemoryStream(Text.Encoding.UTF8.GetBytes("[Data Source]" & vbCrLf)))
