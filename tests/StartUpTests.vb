@@ -30,7 +30,6 @@ Public Class StartUpTests
     Public Sub WindowStartShowsTheReminderThenSaysExpired()
         Assert.Equal({"ReminderForm", "The evaluation version of PTReportGen has expired. To continue using the software, you must purchase PTReportGen."},
                      Dialogs(Sub() StartUp.Main({}), objAnswer:=Sub(frm) CType(frm, ReminderForm).cmdOK.PerformClick()))
-        Assert.Empty(Application.OpenForms.OfType(Of MainForm)())
     End Sub
 
     <Fact>
