@@ -326,7 +326,7 @@ Public Class DialogTests
                 If File.Exists(strOpened) AndAlso File.ReadAllLines(strOpened).Length >= 3 Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.Equal({"http://www.vendor.example/order.htm?ptrpt", "http://www.velnefen.example/index.htm?ptrpt", "mailto:support@velnefen.example"}, File.ReadAllLines(strOpened).OrderByDescending(Function(l) l))
+            Assert.Equal({"http://www.velnefen.example/index.htm?ptrpt", "http://www.vendor.example/order.htm?ptrpt", "mailto:support@velnefen.example"}, File.ReadAllLines(strOpened).OrderBy(Function(l) l, StringComparer.Ordinal))
         Finally
             Environment.SetEnvironmentVariable("PATH", strPath)
         End Try
