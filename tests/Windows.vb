@@ -59,6 +59,16 @@ Friend Module Windows
         Return frmMain
     End Function
 
+    ''' <summary>
+    ''' Answers Mono's file dialog: types the file name and presses its Save or Open button.
+    ''' </summary>
+    Friend Function FileDialogAnswer(ByVal strFile As String) As Action(Of Form)
+        Return Sub(frm)
+                   frm.Controls.OfType(Of ComboBox)().ElementAt(1).Text = strFile
+                   frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
     Friend Function Editor(ByVal frmMain As MainForm) As EditForm
         Return frmMain.MdiChildren.OfType(Of EditForm)().SingleOrDefault()
     End Function

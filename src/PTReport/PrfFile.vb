@@ -710,7 +710,8 @@ nextLoop:
 
             swriter.WriteLine(ControlChars.CrLf & "[SQL]")
             If txtText.TextLength > 0 Then
-                swriter.Write(txtText.Text.Replace(vbLf, vbCrLf))
+                ' Mono's text box keeps CR LF, which must not become CR CR LF.
+                swriter.Write(txtText.Text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf))
             End If
             PrfTextChanged = False
 
