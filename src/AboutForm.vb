@@ -18,11 +18,9 @@ Friend Class AboutForm
         AppInfo = Nothing
     End Sub
     Private Sub lblEmail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblEmail.Click
-        ' Mono cannot open an address itself, so on Linux xdg-open does it for the shell.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "mailto:support@velnefen.example") Else System.Diagnostics.Process.Start("mailto:support@velnefen.example")
+        OpenWithShell("mailto:support@velnefen.example")
     End Sub
     Private Sub lblHomePage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblHomePage.Click
-        ' Mono cannot open an address itself, so on Linux xdg-open does it for the shell.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "http://www.velnefen.example/index.htm?ptrpt") Else System.Diagnostics.Process.Start("http://www.velnefen.example/index.htm?ptrpt")
+        OpenWithShell("http://www.velnefen.example/index.htm?ptrpt")
     End Sub
 End Class

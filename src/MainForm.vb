@@ -340,8 +340,7 @@ Friend Class MainForm
             strFileName = GetActualFileName(prf.LogFileName)
             strEditor = Trim(RegKey.GetSettingString(RegKey.HKEY_CURRENT_USER, strOptionsKey, "LogEditor", ""))
             If strEditor = "" Then
-                ' As in AboutForm: under Mono, xdg-open opens a file for the shell.
-                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & strFileName & """") Else Process.Start(strFileName)
+                OpenWithShell(strFileName)
             Else
                 Process.Start(strEditor, """" & strFileName & """")
             End If

@@ -3,8 +3,7 @@ Option Explicit On
 Friend Class ReminderForm
     Inherits System.Windows.Forms.Form
     Private Sub cmdBuy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuy.Click
-        ' Mono cannot open an address itself, so on Linux xdg-open does it for the shell.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "http://www.vendor.example/order.htm?ptrpt") Else System.Diagnostics.Process.Start("http://www.vendor.example/order.htm?ptrpt")
+        OpenWithShell("http://www.vendor.example/order.htm?ptrpt")
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click

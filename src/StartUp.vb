@@ -34,6 +34,19 @@ Module StartUp
     VB.MsgBox(msg, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, My.Application.Info.ProductName)
 
   End Sub
+
+  ''' <summary>
+  ''' Opens an address or a file with the system's program. Mono cannot do that itself, so on
+  ''' Linux xdg-open does it for the shell.
+  ''' </summary>
+  Public Sub OpenWithShell(ByVal strTarget As String)
+    If Environment.OSVersion.Platform = PlatformID.Unix Then
+      Process.Start("xdg-open", """" & strTarget & """")
+    Else
+      Process.Start(strTarget)
+    End If
+  End Sub
+
   'Private sub for displaying the usage
   Private Sub PrintUsage()
     Console.WriteLine(My.Application.Info.ProductName & " " & My.Application.Info.Version.ToString())
