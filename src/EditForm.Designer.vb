@@ -103,6 +103,7 @@ Partial Class EditForm
         Me.mnuEditRedo.Image = CType(resources.GetObject("mnuEditRedo.Image"), System.Drawing.Image)
         Me.mnuEditRedo.ImageTransparentColor = System.Drawing.Color.Black
         Me.mnuEditRedo.Name = "mnuEditRedo"
+        Me.mnuEditRedo.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
         Me.mnuEditRedo.ShortcutKeyDisplayString = "Ctrl+Y"
         Me.mnuEditRedo.Size = New System.Drawing.Size(173, 22)
         Me.mnuEditRedo.Text = "&Redo"
@@ -150,6 +151,7 @@ Partial Class EditForm
         'mnuEditSelectAll
         '
         Me.mnuEditSelectAll.Name = "mnuEditSelectAll"
+        Me.mnuEditSelectAll.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.A), System.Windows.Forms.Keys)
         Me.mnuEditSelectAll.ShortcutKeyDisplayString = "Ctrl+A"
         Me.mnuEditSelectAll.Size = New System.Drawing.Size(173, 22)
         Me.mnuEditSelectAll.Text = "Select &All"

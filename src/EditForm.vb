@@ -344,7 +344,8 @@ Public Class EditForm
 
     Private Sub mnuEditSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditSelectAll.Click
         txtEdit.Focus()
-        SendKeys.Send("^a")
+        ' Selected directly: Mono's Ctrl+A and SelectAll select nothing from an empty last line.
+        txtEdit.Select(0, txtEdit.TextLength)
     End Sub
 
     Private Sub mnuEditFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditFind.Click, btnFind.Click

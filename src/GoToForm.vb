@@ -95,7 +95,7 @@ NextLine:
 		Dim i As Short
 		Dim TempLineCount As Integer
 		
-        tmpForm = CType(Me.Owner, PTReportGen.EditForm)
+        tmpForm = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
 		
 		If tmpForm Is Nothing Then Exit Sub
 		
@@ -152,7 +152,8 @@ NextLine:
 	Private Sub GoToForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim tmpForm As PTReportGen.EditForm
 
-        tmpForm = CType(Me.Owner, PTReportGen.EditForm)
+        ' Mono's ShowDialog makes the main window the owner; its active child is the editor.
+        tmpForm = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
 		
 		If Not (tmpForm Is Nothing) Then
 			' The extra parentheses pass a copy, so the ByRef parameter cannot change the editor

@@ -48,7 +48,8 @@ Friend Class RunForm
 
 
             Dim frmEd As EditForm
-            frmEd = Me.Owner
+            ' Mono's ShowDialog makes the main window the owner; its active child is the editor.
+            frmEd = If(TryCast(Me.Owner, EditForm), Me.Owner.ActiveMdiChild)
             If Not frmEd Is Nothing Then
                 StartUp.prf.Run(Nothing, frmEd.txtEdit)
             End If

@@ -12,6 +12,18 @@ Public Class DialogTests
         Pump()
     End Sub
 
+    ''' <summary>
+    ''' Types the keys into the editor inside a message loop, where menu shortcuts are processed.
+    ''' </summary>
+    Private Shared Sub Press(ByVal frmEdit As EditForm, ByVal strKeys As String)
+        frmEdit.EnableEditMenus()
+        InMessageLoop(Sub()
+                          frmEdit.txtEdit.Focus()
+                          SendKeys.Send(strKeys)
+                      End Sub)
+        Pump()
+    End Sub
+
     <Fact>
     Public Sub EditMenuWorksOnTheTextAndMarksItChanged()
         Using frmMain As MainForm = NewMainForm(NewDefinition("@a = EXECSQL() SELECT 1"))
@@ -29,11 +41,19 @@ Public Class DialogTests
             Click(frmEdit, frmEdit.mnuEditRedo)
             Assert.Equal(" = EXECSQL() SELECT 1", txtEdit.Text)
             Click(frmEdit, frmEdit.mnuEditUndo)
+            Press(frmEdit, "^y")
+            Assert.Equal(" = EXECSQL() SELECT 1", txtEdit.Text)
+            Click(frmEdit, frmEdit.mnuEditUndo)
             txtEdit.Select(txtEdit.TextLength, 0)
             Click(frmEdit, frmEdit.mnuEditPaste)
             Assert.EndsWith("SELECT 1@a", txtEdit.Text)
+            txtEdit.AppendText(vbLf)
+            txtEdit.Select(txtEdit.TextLength, 0)
             Click(frmEdit, frmEdit.mnuEditSelectAll)
-            Assert.Equal(txtEdit.TextLength, txtEdit.SelectionLength)
+            Assert.Equal(txtEdit.Text, txtEdit.SelectedText)
+            txtEdit.Select(txtEdit.TextLength, 0)
+            Press(frmEdit, "^a")
+            Assert.Equal(txtEdit.Text, txtEdit.SelectedText)
             Click(frmEdit, frmEdit.mnuEditDelete)
             Assert.Equal("", txtEdit.Text)
             StartUp.prf.PrfTextChanged = False
@@ -90,24 +110,29 @@ Public Class DialogTests
     Public Sub GoToListsLabelsAndJumpsToALabelOrALine()
         Using frmMain As MainForm = NewMainForm(NewDefinition(Script))
             Dim frmEdit As EditForm = Editor(frmMain)
-            Dim frmGoTo As New GoToForm()
-            frmGoTo.Owner = frmEdit
-            frmGoTo.Show()
-            Pump()
-            Assert.Equal({"(Top)", "@a", "@b", "(Bottom)"}, frmGoTo.lstFunction.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
-            Assert.Equal("( 1 - 4 )", frmGoTo.lblLineCnt.Text)
-            frmGoTo.txtFunction.Text = "@b"
-            frmGoTo.cmdOK.PerformClick()
-            Assert.Equal(frmEdit.txtEdit.GetFirstCharIndexFromLine(1), frmEdit.txtEdit.SelectionStart)
-            Assert.False(frmGoTo.Visible)
-
-            frmGoTo = New GoToForm() With {.Owner = frmEdit}
-            frmGoTo.Show()
-            frmGoTo.tabGoTo.SelectedIndex = 1
-            frmGoTo.txtLine.Text = "9"
-            Assert.Equal({"Line number out of range."}, Dialogs(Sub() frmGoTo.cmdOK.PerformClick()))
-            frmGoTo.txtLine.Text = "3"
-            frmGoTo.cmdOK.PerformClick()
+            Dim strLabels() As String = Nothing
+            Dim lstSeen As New List(Of String)
+            InMessageLoop(Sub()
+                              Assert.Equal({"GoToForm"}, Dialogs(Sub() frmEdit.mnuEditGoto.PerformClick(), objAnswer:=Sub(frm)
+                                                                                                                     Dim frmGoTo As GoToForm = CType(frm, GoToForm)
+                                                                                                                     strLabels = frmGoTo.lstFunction.Items.Cast(Of Object)().Select(Function(o) CStr(o)).Concat({frmGoTo.lblLineCnt.Text}).ToArray()
+                                                                                                                     frmGoTo.txtFunction.Text = "@c"
+                                                                                                                     lstSeen.AddRange(Dialogs(Sub() frmGoTo.cmdOK.PerformClick()))
+                                                                                                                     frmGoTo.txtFunction.Text = "@b"
+                                                                                                                     frmGoTo.cmdOK.PerformClick()
+                                                                                                                 End Sub))
+                              Assert.Equal({"(Top)", "@a", "@b", "(Bottom)", "( 1 - 4 )"}, strLabels)
+                              Assert.Equal(frmEdit.txtEdit.GetFirstCharIndexFromLine(1), frmEdit.txtEdit.SelectionStart)
+                              Dialogs(Sub() frmEdit.mnuEditGoto.PerformClick(), objAnswer:=Sub(frm)
+                                                                                             Dim frmGoTo As GoToForm = CType(frm, GoToForm)
+                                                                                             frmGoTo.tabGoTo.SelectedIndex = 1
+                                                                                             frmGoTo.txtLine.Text = "9"
+                                                                                             lstSeen.AddRange(Dialogs(Sub() frmGoTo.cmdOK.PerformClick()))
+                                                                                             frmGoTo.txtLine.Text = "3"
+                                                                                             frmGoTo.cmdOK.PerformClick()
+                                                                                         End Sub)
+                          End Sub)
+            Assert.Equal({"Please input a valid function label.", "Line number out of range."}, lstSeen)
             Assert.Equal(frmEdit.txtEdit.GetFirstCharIndexFromLine(2), frmEdit.txtEdit.SelectionStart)
             frmMain.Close()
         End Using
@@ -194,53 +219,62 @@ Public Class DialogTests
 
     <Fact>
     Public Sub RunAsksParameterValuesRunsTheEditorsScriptAndEndStopsIt()
-        ' The run leaves the trial expired, so this window and its owners are never closed.
-        Dim frmMain As MainForm = NewMainForm(NewDefinition("@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT product FROM sales WHERE region = '&region'" & vbCrLf &
+        Using frmMain As MainForm = NewMainForm(NewDefinition("@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT product FROM sales WHERE region = '&region'" & vbCrLf &
             "@e = EXECSQL(CONNECT=nope) SELECT 1" & vbCrLf, Head & "[Parameter]" & vbCrLf & "Name1=&region" & vbCrLf & "Default1=East" & vbCrLf))
-        Dim frmEdit As EditForm = Editor(frmMain)
-        StartUp.frmRun = New RunForm() With {.Owner = frmEdit}
-        StartUp.frmRun.Show()
-        Pump()
-        StartUp.frmRun.chkDispReport.Checked = True
-        Dim swOut As New StringWriter()
-        Dim objOldOut As TextWriter = Console.Out
-        Console.SetOut(swOut)
-        Try
-            Assert.Equal({"InputParametersForm"}, Dialogs(Sub() StartUp.frmRun.cmdStart.PerformClick(), objAnswer:=Sub(frm)
-                                                                                                                   CType(frm, InputParametersForm).pnlText.Controls(0).Text = "West"
-                                                                                                                   CType(frm, InputParametersForm).cmdOK.PerformClick()
-                                                                                                               End Sub))
-        Finally
-            Console.SetOut(objOldOut)
-        End Try
-        With StartUp.frmRun
-            Assert.Equal({"Done", "2", "1"}, { .lblStatus.Text, .lblSQLsCount.Text, .lblErrorsCount.Text})
-            Assert.Contains("WHERE region = 'West'", .txtLog.Text)
-            Assert.Contains("[e]    Failure.", .txtLog.Text)
-            Assert.True(.cmdClose.Enabled And Not .cmdStart.Enabled)
-        End With
-        Assert.Contains("Plums" & vbTab & vbTab, Block(swOut.ToString(), "Sales"))
+            Dim frmEdit As EditForm = Editor(frmMain)
+            Dim lstSeen As New List(Of String)
+            Dim strRun() As String = Nothing
+            Dim blnEnded As Boolean = False
+            ' Closing the run window with the trial expired ends the program, so each answer
+            ' restores the state behind the check before it clicks Close.
+            Dim objClose As Action(Of RunForm) = Sub(frmRun)
+                                                     strRun = {frmRun.lblStatus.Text, frmRun.lblSQLsCount.Text, frmRun.lblErrorsCount.Text, frmRun.txtLog.Text, CStr(frmRun.cmdClose.Enabled And Not frmRun.cmdStart.Enabled)}
+                                                     StartUp.isExpired = False
+                                                     frmRun.cmdClose.PerformClick()
+                                                 End Sub
+            Dim swOut As New StringWriter()
+            Dim objOldOut As TextWriter = Console.Out
+            Console.SetOut(swOut)
+            Try
+                InMessageLoop(Sub() lstSeen.AddRange(Dialogs(Sub() frmEdit.mnuReportRun.PerformClick(), objAnswer:=Sub(frm)
+                                                                                                                      Dim frmRun As RunForm = CType(frm, RunForm)
+                                                                                                                      frmRun.chkDispReport.Checked = True
+                                                                                                                      lstSeen.AddRange(Dialogs(Sub() frmRun.cmdStart.PerformClick(), objAnswer:=Sub(frmPar)
+                                                                                                                                                                                                    CType(frmPar, InputParametersForm).pnlText.Controls(0).Text = "West"
+                                                                                                                                                                                                    CType(frmPar, InputParametersForm).cmdOK.PerformClick()
+                                                                                                                                                                                                End Sub))
+                                                                                                                      objClose(frmRun)
+                                                                                                                  End Sub)))
+                Assert.Equal({"InputParametersForm", "RunForm"}, lstSeen)
+                Assert.Equal({"Done", "2", "1", "True"}, {strRun(0), strRun(1), strRun(2), strRun(4)})
+                Assert.Contains("WHERE region = 'West'", strRun(3))
+                Assert.Contains("[e]    Failure.", strRun(3))
+                Assert.Contains("Plums" & vbTab & vbTab, Block(swOut.ToString(), "Sales"))
 
-        StartUp.isExpired = False
-        Dim frmRun As New RunForm() With {.Owner = frmEdit}
-        StartUp.frmRun = frmRun
-        frmEdit.txtEdit.Text = "@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT g FROM generate_series(1, 3000) g" & vbCrLf
-        frmRun.Show()
-        Pump()
-        Dim blnEnded As Boolean = False
-        Using objEnd As New Timer() With {.Interval = 20}
-            AddHandler objEnd.Tick, Sub()
-                                        If frmRun.cmdEnd.Enabled And Not blnEnded Then
-                                            blnEnded = True
-                                            frmRun.cmdEnd.PerformClick()
-                                        End If
-                                    End Sub
-            objEnd.Start()
-            Dialogs(Sub() frmRun.cmdStart.PerformClick(), DialogResult.Yes)
+                frmEdit.txtEdit.Text = "@r = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT g FROM generate_series(1, 3000) g" & vbCrLf
+                InMessageLoop(Sub() Dialogs(Sub() frmEdit.mnuReportRun.PerformClick(), objAnswer:=Sub(frm)
+                                                                                                     Dim frmRun As RunForm = CType(frm, RunForm)
+                                                                                                     Using objEnd As New Timer() With {.Interval = 20}
+                                                                                                         AddHandler objEnd.Tick, Sub()
+                                                                                                                                     If frmRun.cmdEnd.Enabled And Not blnEnded Then
+                                                                                                                                         blnEnded = True
+                                                                                                                                         frmRun.cmdEnd.PerformClick()
+                                                                                                                                     End If
+                                                                                                                                 End Sub
+                                                                                                         objEnd.Start()
+                                                                                                         Dialogs(Sub() frmRun.cmdStart.PerformClick(), DialogResult.Yes)
+                                                                                                     End Using
+                                                                                                     objClose(frmRun)
+                                                                                                 End Sub))
+            Finally
+                Console.SetOut(objOldOut)
+            End Try
+            Assert.True(blnEnded)
+            Assert.Contains("Interrupted by user.", strRun(3))
+            StartUp.prf.PrfHeadChanged = False
+            StartUp.prf.PrfTextChanged = False
+            frmMain.Close()
         End Using
-        Assert.True(blnEnded)
-        Assert.Contains("Interrupted by user.", frmRun.txtLog.Text)
-        StartUp.prf.PrfTextChanged = False
     End Sub
 
     <Fact>

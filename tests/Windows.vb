@@ -19,11 +19,13 @@ Friend Module Windows
     ''' <summary>
     ''' Runs the action while a timer answers each modal window it opens: objAnswer handles it, or
     ''' it is closed with intAnswer. Returns a message box's text, or another window's type name.
+    ''' A window whose answer fails is closed, and the failure is thrown when the action returns.
     ''' </summary>
     Friend Function Dialogs(ByVal objAction As Action, Optional ByVal intAnswer As DialogResult = DialogResult.OK,
                             Optional ByVal objAnswer As Action(Of Form) = Nothing) As List(Of String)
         Dim lstSeen As New List(Of String)
         Dim lstDone As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim objError As Exception = Nothing
         Using objTimer As New Timer() With {.Interval = 100}
             AddHandler objTimer.Tick,
                 Sub()
@@ -32,15 +34,44 @@ Friend Module Windows
                             lstDone.Add(frm)
                             Dim objText As Reflection.FieldInfo = frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                             lstSeen.Add(If(objText Is Nothing, frm.GetType().Name, CStr(objText.GetValue(frm))))
-                            If objAnswer Is Nothing OrElse objText IsNot Nothing Then frm.DialogResult = intAnswer Else objAnswer(frm)
+                            Try
+                                If objAnswer Is Nothing OrElse objText IsNot Nothing Then frm.DialogResult = intAnswer Else objAnswer(frm)
+                            Catch ex As Exception
+                                objError = ex
+                                frm.DialogResult = DialogResult.Abort
+                            End Try
                         End If
                     Next
                 End Sub
             objTimer.Start()
             objAction()
         End Using
+        If objError IsNot Nothing Then Throw New Exception("Answering " & String.Join(", ", lstSeen), objError)
         Return lstSeen
     End Function
+
+    ''' <summary>
+    ''' Runs the action inside a message loop, as the windows run under Main's Application.Run: a
+    ''' dialog shown there gets the owner that it gets for a user.
+    ''' </summary>
+    Friend Sub InMessageLoop(ByVal objAction As Action)
+        Dim objContext As New ApplicationContext()
+        Dim objError As Exception = Nothing
+        Using objTimer As New Timer() With {.Interval = 10}
+            AddHandler objTimer.Tick, Sub()
+                                          objTimer.Stop()
+                                          Try
+                                              objAction()
+                                          Catch ex As Exception
+                                              objError = ex
+                                          End Try
+                                          objContext.ExitThread()
+                                      End Sub
+            objTimer.Start()
+            Application.Run(objContext)
+        End Using
+        If objError IsNot Nothing Then Throw New Exception("In the message loop", objError)
+    End Sub
 
     ''' <summary>
     ''' A main window behind the trial check, as Main starts it after loading pconv.cfg, with tips at
