@@ -212,7 +212,7 @@ Friend Class DataSourceForm
         DataChanged = True
     End Sub
 
-    Private Sub txtDSPassword_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDSPassword.TextChanged
+    Private Sub txtDSPassword_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDSPassword.TextChanged, txtDSUser.TextChanged
         DataChanged = True
     End Sub
 

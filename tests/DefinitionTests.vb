@@ -49,6 +49,10 @@ Public Class DefinitionTests
         Assert.Equal({"ptpass", ""}, StartUp.prf.DataSources.Select(Function(d) d.Password))
         Assert.Contains("pwd=ptpass", StartUp.prf.DataSources(1).ConString.ToLower())
         Assert.Contains("[r]    Success.", strLog)
+        Dim strPlain As String = "DSN=ptreport;UID=ptclerk;PWD=abcd1234"
+        RunReport(Head.Replace("User1=ptuser" & vbCrLf & "Password1=ptpass", "ConnectionString1=" & strPlain) & "[SQL]" & vbCrLf & "@r = EXECSQL() SELECT 1" & vbCrLf, strLog)
+        Assert.Equal(strPlain, StartUp.prf.DataSources(0).ConString)
+        Assert.Contains("[r]    Success.", strLog)
     End Sub
 
     <Fact>

@@ -179,6 +179,10 @@ Public Class DialogTests
                                                                           End Sub)
             Assert.StartsWith("Error!", Dialogs(Sub() frmConfig.cmdTestDS.PerformClick()).Single())
             Dialogs(Sub() frmConfig.cmdModifyDS.PerformClick(), objAnswer:=objSource)
+            Dialogs(Sub() frmConfig.cmdModifyDS.PerformClick(), objAnswer:=Sub(frm)
+                                                                              CType(frm, DataSourceForm).txtDSUser.Text = "clerk"
+                                                                              CType(frm, DataSourceForm).cmdOK.PerformClick()
+                                                                          End Sub)
             Dialogs(Sub() frmConfig.cmdAddDS.PerformClick(), objAnswer:=Sub(frm)
                                                                            CType(frm, DataSourceForm).txtDSName.Text = "gone"
                                                                            CType(frm, DataSourceForm).cmdOK.PerformClick()
@@ -208,11 +212,13 @@ Public Class DialogTests
             frmConfig.cmdOK.PerformClick()
             With StartUp.prf
                 Assert.Equal({"deck.pptx", "report\deck.pdf", "PDF", "log\deck.log"}, {.TemplateFileName, .ReportFileName, .ReportFileType, .LogFileName})
-                Assert.Equal({"ptreport|ptuser|ptpass||0", "other|||Data Source=db;User ID=u;Password=p|2"}, .DataSources.Select(Function(d) d.Name & "|" & d.User & "|" & d.Password & "|" & d.ConString & "|" & d.Provider))
+                Assert.Equal({"ptreport|clerk|ptpass||0", "other|||Data Source=db;User ID=u;Password=p|2"}, .DataSources.Select(Function(d) d.Name & "|" & d.User & "|" & d.Password & "|" & d.ConString & "|" & d.Provider))
                 Assert.Equal({"&region|Region|East"}, .Parameters.Select(Function(p) p.Name & "|" & p.Title & "|" & p.DefaultValue))
                 Assert.True(.EncryptedPassword And .PrfHeadChanged)
-                .PrfHeadChanged = False
             End With
+            Dim strFile As String = Path.Combine(NewFolder(), "config.ptr")
+            Dialogs(Sub() frmMain.mnuFileSaveAs.PerformClick(), objAnswer:=FileDialogAnswer(strFile))
+            Assert.Contains("User1=clerk" & Environment.NewLine, File.ReadAllText(strFile))
             frmMain.Close()
         End Using
     End Sub

@@ -481,7 +481,7 @@ nextLoop:
                                     If Regex.IsMatch(strField.Substring(16), strParamReg) Then
                                         intParam = CInt(strField.Substring(16))
                                         If intParam >= 1 And intParam <= 10 Then
-                                            DataSources(intParam - 1).ConString = DecryptPasswordInConnection(strProperty)
+                                            DataSources(intParam - 1).ConString = strProperty
                                         End If
                                     End If
 
@@ -587,6 +587,7 @@ nextLoop:
             If EncryptedPassword Then
                 For i = 0 To intDataSrcCnt - 1
                     DataSources(i).Password = DecryptRC4(DataSources(i).Password, DataSources(i).User)
+                    DataSources(i).ConString = DecryptPasswordInConnection(DataSources(i).ConString)
                 Next
             End If
 
