@@ -544,6 +544,8 @@ Module StringPro
                 Return True
             End If
 
+            ' Folders are split at "\" alone, which MONO_IOMAP maps to "/" on Linux.
+            strDirName = strDirName.Replace("/", "\")
             ' The trailing backslash makes the loop below also create the last folder.
             If Right(strDirName, 1) <> "\" Then
                 strDirName = strDirName & "\"

@@ -6,14 +6,17 @@
 <Collection("Program state")>
 Public Class DefinitionTests
     <Fact>
-    Public Sub ParameterValuesReplaceNamesInSqlAndFileNames()
+    Public Sub ParameterValuesReplaceNamesInSqlAndFileNamesWhoseNewFoldersAreMade()
         Dim strLog As String = ""
-        Dim strHead As String = Head.Replace("template.pptx", "&tpl.pptx").Replace("report.log", "log_&region.log") &
+        Dim strFolder As String = NewFolder()
+        Dim strHead As String = Head.Replace("template.pptx", "&tpl.pptx").Replace("report.log", "logs\log_&region.log").Replace("=report.pptx", "=out/&region/report.pptx") &
             "[Parameter]" & vbCrLf & "Name1=&region" & vbCrLf & "Default1=East" & vbCrLf & "Name2=&tpl" & vbCrLf & "Default2=template" & vbCrLf
-        Dim strShown As String = RunReport(strHead & "[SQL]" & vbCrLf & "@r = REPORT(SLIDE=1 TABLE=1 CELL=B2) SELECT product FROM sales WHERE region = '&region' ORDER BY product" & vbCrLf, strLog, {"West"})
+        Dim strShown As String = RunReport(strHead & "[SQL]" & vbCrLf & "@r = REPORT(SLIDE=1 TABLE=1 CELL=B2) SELECT product FROM sales WHERE region = '&region' ORDER BY product" & vbCrLf, strLog, {"West"}, strFolder)
         Assert.Equal({"Apples", "Pears", "Plums"}, Block(strShown, "Sales").Skip(1).Take(3).Select(Function(r) r.Split(CChar(vbTab))(1)))
         Assert.EndsWith("log_West.log", StartUp.prf.ActualLogFileName)
-        Assert.Contains("WHERE region = 'West'", strLog)
+        Assert.Contains("WHERE region = 'West'", File.ReadAllText(Path.Combine(strFolder, "logs", "log_West.log")))
+        Assert.True(Directory.Exists(Path.Combine(strFolder, "out", "West")))
+        Assert.DoesNotContain("Error", strLog)
     End Sub
 
     <Fact>

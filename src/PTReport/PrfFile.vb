@@ -1019,7 +1019,8 @@ nextLoop:
                 LogFileName = RemoveExtesionName(PrfFileName) & ".log"
                 ActualLogFileName = LogFileName
             Else
-                strPath = My.Computer.FileSystem.GetParentPath(ActualLogFileName)
+                ' "/" separates folders on every system, so a name written with "\" splits on Linux too.
+                strPath = My.Computer.FileSystem.GetParentPath(ActualLogFileName.Replace("\", "/"))
                 If strPath <> "" Then
                     MakePathAux(strPath)
                 End If
@@ -1061,7 +1062,7 @@ nextLoop:
                 Throw New System.ApplicationException("The report file is not named correctly.")
             Else
                 ActualReportFileName = My.Computer.FileSystem.CombinePath(strPrfFile, ReplaceParameters(ReportFileName, Parameters))
-                strPath = My.Computer.FileSystem.GetParentPath(ActualReportFileName)
+                strPath = My.Computer.FileSystem.GetParentPath(ActualReportFileName.Replace("\", "/"))
                 If strPath <> "" Then
                     Try
                         MakePathAux(strPath)
