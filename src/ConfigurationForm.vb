@@ -516,34 +516,38 @@ Friend Class ConfigurationForm
         'Set the file type
         CheckFileType()
 
-        ' Fills only empty boxes, putting report and log under "report\" and "log\" beside the
-        ' template. Example: C:\t\deck.pptx gives C:\t\report\deck.pptx and C:\t\log\deck.log.
-        If Trim(txtReportFile.Text) = "" Or Trim(txtLogFile.Text) = "" Then
-            strPath = My.Computer.FileSystem.GetParentPath(Trim(txtTemplateFile.Text))
-            ' A backslash is added only when the folder is not empty and does not already end in
-            ' one. A bare template name gives an empty folder, so the results stay relative, e.g.
-            ' "report\deck.pptx".
-            If strPath.Substring(CInt(IIf(strPath.Length < 1, 0, strPath.Length - 1))) <> "\" And strPath <> "" Then
-                strPath = strPath & "\"
-            End If
-            strBaseName = GetBaseName(Trim(txtTemplateFile.Text))
-
-            If Trim(txtReportFile.Text) = "" Then
-                If cboFileType.SelectedIndex <= 0 Then
-                    strExtension = My.Computer.FileSystem.GetFileInfo(Trim(txtTemplateFile.Text)).Extension
-                Else
-                    udtExtension = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
-                    ' Uses the converter's first extension; an empty first token gives no
-                    ' extension.
-                    strExtension = IIf(udtExtension(0) <> "", "." & udtExtension(0), "")
+        Try
+            ' Fills only empty boxes, putting report and log under "report\" and "log\" beside the
+            ' template. Example: C:\t\deck.pptx gives C:\t\report\deck.pptx and C:\t\log\deck.log.
+            If Trim(txtReportFile.Text) = "" Or Trim(txtLogFile.Text) = "" Then
+                strPath = My.Computer.FileSystem.GetParentPath(Trim(txtTemplateFile.Text))
+                ' A backslash is added only when the folder is not empty and does not already end in
+                ' one. A bare template name gives an empty folder, so the results stay relative, e.g.
+                ' "report\deck.pptx".
+                If strPath.Substring(CInt(IIf(strPath.Length < 1, 0, strPath.Length - 1))) <> "\" And strPath <> "" Then
+                    strPath = strPath & "\"
                 End If
-                txtReportFile.Text = strPath & "report\" & strBaseName & strExtension
-            End If
+                strBaseName = GetBaseName(Trim(txtTemplateFile.Text))
 
-            If Trim(txtLogFile.Text) = "" Then
-                txtLogFile.Text = strPath & "log\" & strBaseName & ".log"
+                If Trim(txtReportFile.Text) = "" Then
+                    If cboFileType.SelectedIndex <= 0 Then
+                        strExtension = My.Computer.FileSystem.GetFileInfo(Trim(txtTemplateFile.Text)).Extension
+                    Else
+                        udtExtension = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
+                        ' Uses the converter's first extension; an empty first token gives no
+                        ' extension.
+                        strExtension = IIf(udtExtension(0) <> "", "." & udtExtension(0), "")
+                    End If
+                    txtReportFile.Text = strPath & "report\" & strBaseName & strExtension
+                End If
+
+                If Trim(txtLogFile.Text) = "" Then
+                    txtLogFile.Text = strPath & "log\" & strBaseName & ".log"
+                End If
             End If
-        End If
+        Catch ex As Exception
+            ' A path that the path check rejects leaves the boxes as they are.
+        End Try
     End Sub
 
     Private Sub txtTemplateFile_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTemplateFile.TextChanged

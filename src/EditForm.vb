@@ -425,6 +425,7 @@ Public Class EditForm
         Dim f As New GoToForm
         f.Owner = CType(Me, Form)
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Private Sub mnuReportConfiguration_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportConfiguration.Click, btnConfiguration.Click
@@ -449,6 +450,7 @@ Public Class EditForm
             mnuReportRun.Enabled = (prf.TemplateFileName <> "" And _
                                     prf.ReportFileName <> "")
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub mnuReportRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportRun.Click, btnRun.Click

@@ -124,7 +124,9 @@ NextLine:
 					Exit Sub
 				End If
 				
-				TempLineCount = CInt(Me.txtLine.Text)
+				' A number past the integer range is held just outside the lines, so it gets the
+				' out-of-range message.
+				TempLineCount = CInt(Math.Min(Math.Max(CDbl(Me.txtLine.Text), 0), LineCount + 1))
 				If TempLineCount < 1 Or TempLineCount > LineCount Then
                     MsgBox("Line number out of range.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Application.Info.ProductName)
 					Me.txtLine.Focus()

@@ -66,9 +66,12 @@ Friend Class OptionsForm
 			dlgSelectEditorOpen.Filter = "Executable Files (*.exe)|*.exe|All Type Files (*.*)|*.*"
             dlgSelectEditorOpen.CheckFileExists = True
             If txtLogEditor.Text.Trim <> "" Then
-                ' If the path text is invalid, GetParentPath can throw. The catch then skips
-                ' showing the dialog.
-                dlgSelectEditorOpen.InitialDirectory = My.Computer.FileSystem.GetParentPath(txtLogEditor.Text)
+                ' If the path text is invalid, GetParentPath can throw. The dialog then opens in
+                ' its own folder.
+                Try
+                    dlgSelectEditorOpen.InitialDirectory = My.Computer.FileSystem.GetParentPath(txtLogEditor.Text)
+                Catch ex As Exception
+                End Try
             End If
             If dlgSelectEditorOpen.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso dlgSelectEditorOpen.FileName.Length > 0 Then
                 txtLogEditor.Text = dlgSelectEditorOpen.FileName
@@ -84,27 +87,25 @@ Friend Class OptionsForm
             Dim Ident As String
             Try
                 Dim frm As EditForm
-                ' Font choices are applied and saved only while an EditForm is open.
+                ' Font choices are saved, and applied to the EditForm when one is open.
                 If blnFontNameChanged Or blnFontSizeChanged Then
                     frm = CType(GetForm("EditForm"), EditForm)
-                    If frm IsNot Nothing Then
-                        frm.txtEdit.Font = lblFontSample.Font
-                        If blnFontNameChanged Then
-                            ' &H80000001 is the Windows HKEY_CURRENT_USER handle, so settings are
-                            ' per-user.
-                            lvl = &H80000001
-                            AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
-                            Ident = "FontName"
-                            RegKey.SaveSettingValue(lvl, AppKey, Ident, lblFontSample.Font.Name)
-                        End If
-                        If blnFontSizeChanged Then
-                            lvl = &H80000001
-                            AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
-                            Ident = "FontSize"
-                            ' The size is stored as a whole number of points, rounded the same way
-                            ' as the combo text.
-                            RegKey.SaveSettingValue(lvl, AppKey, Ident, CType(lblFontSample.Font.SizeInPoints, Short))
-                        End If
+                    If frm IsNot Nothing Then frm.txtEdit.Font = lblFontSample.Font
+                    If blnFontNameChanged Then
+                        ' &H80000001 is the Windows HKEY_CURRENT_USER handle, so settings are
+                        ' per-user.
+                        lvl = &H80000001
+                        AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
+                        Ident = "FontName"
+                        RegKey.SaveSettingValue(lvl, AppKey, Ident, lblFontSample.Font.Name)
+                    End If
+                    If blnFontSizeChanged Then
+                        lvl = &H80000001
+                        AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
+                        Ident = "FontSize"
+                        ' The size is stored as a whole number of points, rounded the same way
+                        ' as the combo text.
+                        RegKey.SaveSettingValue(lvl, AppKey, Ident, CType(lblFontSample.Font.SizeInPoints, Short))
                     End If
                 End If
                 If blnDefDirectoryChanged Then

@@ -220,7 +220,7 @@ Module PPTModule
                 Exit Function
             End If
             If lngColId > 26 Then
-                GetCellAddress = Chr((lngColId - 1) \ 26 + 64) & Chr(lngColId - (lngColId - 1) \ 26 * 26 + 64)
+                GetCellAddress = Chr((lngColId - 1) \ 26 + 64) & Chr(lngColId - ((lngColId - 1) \ 26) * 26 + 64)
             Else
                 GetCellAddress = Chr(lngColId + 64)
             End If
@@ -338,9 +338,9 @@ Module PPTModule
             ElseIf lngColId <= 27 Then
                 GetSheetCellAddress = Chr(lngColId - 1 + 64)
             ElseIf lngColId <= 703 Then
-                GetSheetCellAddress = Chr((lngColId - 2) \ 26 + 64) & Chr(lngColId - (lngColId - 2) \ 26 * 26 + 64 - 1)
+                GetSheetCellAddress = Chr((lngColId - 2) \ 26 + 64) & Chr(lngColId - ((lngColId - 2) \ 26) * 26 + 64 - 1)
             Else
-                GetSheetCellAddress = Chr((lngColId - 2) \ 676 + 64) & Chr((lngColId - (lngColId - 2) \ 676 * 676) \ 26 + 64) & Chr(lngColId - (lngColId - 2) \ 676 * 676 - (lngColId - (lngColId - 2) \ 676 * 676 - 2) \ 26 * 26 + 64 - 1)
+                GetSheetCellAddress = Chr((lngColId - 28) \ 676 + 64) & Chr((lngColId - ((lngColId - 28) \ 676) * 676 - 2) \ 26 + 64) & Chr(lngColId - ((lngColId - 28) \ 676) * 676 - ((lngColId - ((lngColId - 28) \ 676) * 676 - 2) \ 26) * 26 + 64 - 1)
             End If
         End If
         If lngRowId > 4000 Or lngRowId < 0 Then
@@ -427,13 +427,13 @@ Module PPTModule
                     lngColor1 = .Font.Color.RGB
                     ' Lengths are clamped at 0 so that an empty section does not pass a negative
                     ' count to Characters.
-                    intIIf = CInt(IIf(iPos2 - iPos1 - 2 > 0, iPos2 - iPos1 - 2, 0))
+                    intIIf = CInt(IIf(iPos2 - iPos1 - 1 > 0, iPos2 - iPos1 - 1, 0))
                     lngColor2 = .Characters(iPos1 + 1, intIIf).Font.Color.RGB
                     intIIf = CInt(IIf(Len(s) - iPos2 > 0, Len(s) - iPos2, 0))
                     lngColor3 = .Characters(iPos2 + 1, intIIf).Font.Color.RGB
                 Else
                     lngColor1 = .Font.Color.RGB
-                    intIIf = CInt(IIf(Len(s) - iPos1 - 1 > 0, Len(s) - iPos1 - 1, 0))
+                    intIIf = CInt(IIf(Len(s) - iPos1 > 0, Len(s) - iPos1, 0))
                     lngColor2 = .Characters(iPos1 + 1, intIIf).Font.Color.RGB
                     lngColor3 = lngColor1
                 End If

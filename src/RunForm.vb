@@ -35,6 +35,7 @@ Friend Class RunForm
             If frmInPar.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                 flagCancel = True 'Let the button UNload the Form so procedure halted
             End If
+            frmInPar.Dispose()
         End If
         If Not flagCancel Then
             ' Start and Close are disabled before Run, so neither can be clicked again while the

@@ -68,8 +68,7 @@ Module StartUp
   ''' <summary>
   ''' Replaces or adds the user and password in a connection string, passed ByRef. Existing keys are
   ''' matched case-insensitively and keep their original spelling. When a key is absent, its name
-  ''' depends on the provider. The Finally writes the builder's string back whether or not an
-  ''' exception was caught.
+  ''' depends on the provider. A string that the builder cannot parse is left as it was.
   ''' </summary>
   Private Sub SetPasswordInConnection(ByVal intProvider As Short, ByRef strConnectionString As String, ByVal strUser As String, ByVal strPassword As String)
     Dim objDbConnectionStrBuilder As DbConnectionStringBuilder
@@ -97,10 +96,10 @@ Module StartUp
             PrfFile.DataSourceStruct.DataSourceTypeEnum.SQLClient, _
             PrfFile.DataSourceStruct.DataSourceTypeEnum.AS400
             strUserKey = "user id"
-            strPwdKey = "password"
+            If strPwdKey = "" Then strPwdKey = "password"
           Case Else
             strUserKey = "uid"
-            strPwdKey = "pwd"
+            If strPwdKey = "" Then strPwdKey = "pwd"
         End Select
         objDbConnectionStrBuilder.Add(strUserKey, strUser)
       End If
@@ -118,9 +117,8 @@ Module StartUp
         End Select
         objDbConnectionStrBuilder.Add(strPwdKey, strPassword)
       End If
-    Catch ex As System.Exception
-    Finally
       strConnectionString = objDbConnectionStrBuilder.ConnectionString
+    Catch ex As System.Exception
     End Try
   End Sub
 

@@ -558,6 +558,8 @@ Module StringPro
             ' is never created. Folders are then created shallowest first.
             lngPos2 = InStr(lngPos + 1, strDirName, "\")
             lngPos = lngPos2
+            ' A network path also skips its server, so the loop starts at "\\server\share".
+            If Left(strDirName, 2) = "\\" Then lngPos = InStr(3, strDirName, "\")
             Do
                 lngPos2 = InStr(lngPos + 1, strDirName, "\")
                 lngPos = lngPos2

@@ -117,5 +117,9 @@ Public Class DefinitionTests
         RunReport(Head.Replace("template.pptx", "none.pptx") & "[SQL]" & vbCrLf & "@r = EXECSQL() SELECT 1" & vbCrLf, strLog)
         Assert.Contains("none.pptx"" does not exist.", strLog)
         Assert.Equal(1, StartUp.prf.ErrorsCount)
+        RunReport(Head & "[SQL]" & vbCrLf & "@a = REPORT(SLIDE=1 TABLE=1 GROUP=region CELL=A2" & vbCrLf & "@b = EXECSQL() SELECT 1" & vbCrLf, strLog)
+        Assert.Contains("Parse error in [a].", strLog)
+        Assert.Contains("[b]    EXECSQL()", strLog)
+        Assert.Contains("[b]    Success.", strLog)
     End Sub
 End Class

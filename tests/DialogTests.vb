@@ -147,6 +147,13 @@ Public Class DialogTests
             frmConfig.Show()
             Pump()
             frmConfig.txtTemplateFile.Focus()
+            frmConfig.txtTemplateFile.Text = "templates/"
+            Assert.Empty(Dialogs(Sub()
+                                     frmConfig.txtLogFile.Focus()
+                                     Pump()
+                                 End Sub))
+            Assert.Equal({"", ""}, {frmConfig.txtReportFile.Text, frmConfig.txtLogFile.Text})
+            frmConfig.txtTemplateFile.Focus()
             frmConfig.txtTemplateFile.Text = "deck.pptx"
             frmConfig.txtLogFile.Focus()
             Pump()
@@ -304,6 +311,14 @@ Public Class DialogTests
             Pump()
             Assert.Equal({Drawing.FontFamily.Families.Last().Name, "14", "/tmp/reports", "/usr/bin/editor"},
                          {frmOptions.cboFontName.Text, frmOptions.cboFontSize.Text, frmOptions.txtDefDirectory.Text, frmOptions.txtLogEditor.Text})
+            ' Without an editor the font is saved too.
+            frmOptions.cboFontSize.Text = "16"
+            frmOptions.cmdOK.PerformClick()
+        End Using
+        Using frmOptions As New OptionsForm()
+            frmOptions.Show()
+            Pump()
+            Assert.Equal("16", frmOptions.cboFontSize.Text)
             frmOptions.cmdCancel.PerformClick()
         End Using
     End Sub

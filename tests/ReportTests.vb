@@ -29,6 +29,9 @@ Public Class ReportTests
                       "West" & vbTab & "Pears" & vbTab & "10.00", "West" & vbTab & "Plums" & vbTab & "75.25"}, lstRows.Take(6))
         Assert.Equal("Total" & vbTab & vbTab, lstRows.Last())
         Assert.Contains("[list]    Returns 5 records from the data source.", strLog)
+        lstRows = Block(Run("@n = REPORT(SLIDE=1 TABLE=1 CELL=A2) SELECT region, product, NULLIF(amount, 0) FROM sales ORDER BY region, product", strLog), "Sales")
+        Assert.Contains("[n]    Success.", strLog)
+        Assert.Equal("West" & vbTab & "Pears" & vbTab & "10.00", lstRows(4))
     End Sub
 
     <Fact>
@@ -50,6 +53,8 @@ Public Class ReportTests
         Dim lstRows As List(Of String) = Block(Run("@r = REPORT(SLIDE=1 TABLE=2 CELL=B1 FILLORDER=COL) SELECT product, amount FROM sales ORDER BY product, amount", strLog), "Across")
         Assert.Equal("Product" & vbTab & "Apples" & vbTab & "Apples" & vbTab & "Pears" & vbTab & "Pears" & vbTab & "Plums", lstRows(0))
         Assert.Equal("Amount" & vbTab & "0.0" & vbTab & "120.5" & vbTab & "-30.0" & vbTab & "10.0" & vbTab & "75.3", lstRows(1))
+        Dim strShown As String = Run("@r = REPORT(SLIDE=1 TABLE=2 CELL=B1 FILLORDER=COL GROUP=1 PAGEBREAK=G) SELECT product, amount FROM sales ORDER BY product, amount", strLog)
+        Assert.Equal({"Product" & vbTab & "Pears" & vbTab, "Amount" & vbTab & "-30.0" & vbTab & "10.0"}, Block(strShown, "Across", 2))
     End Sub
 
     <Fact>
@@ -57,6 +62,9 @@ Public Class ReportTests
         Dim strLog As String = ""
         Dim lstRows As List(Of String) = Block(Run("@g = REPORT(SLIDE=1 TABLE=1 CELL=A2 GROUP=region GROUPRANGE=A2:C2)" & Sales, strLog), "Sales")
         Assert.Equal({"East", "", "West", "", ""}, lstRows.Skip(1).Take(5).Select(Function(r) r.Split(CChar(vbTab))(0)))
+        lstRows = Block(Run("@g = REPORT(SLIDE=1 TABLE=1 CELL=A2 GROUP=1 GROUPRANGE=A2:C2) SELECT NULLIF(region, 'West'), product, amount FROM sales ORDER BY region, product", strLog), "Sales")
+        Assert.Equal({"East", "", "", "", ""}, lstRows.Skip(1).Take(5).Select(Function(r) r.Split(CChar(vbTab))(0)))
+        Assert.Contains("[g]    Success.", strLog)
         Run("@g = REPORT(SLIDE=1 TABLE=1 CELL=A3 GROUP=1 GROUPRANGE=A2:C3)" & Sales, strLog)
         Assert.Contains("You should add a pagebreak by group", strLog)
         Assert.Contains("[g]    Failure.", strLog)
@@ -104,6 +112,11 @@ Public Class ReportTests
         Dim intSecond As Integer = Array.IndexOf(strLines, "TEXT Product 20 20 300 40", intFirst + 1)
         Assert.Equal({"Apples", "120.50"}, {strLines(intSecond + 1), strLines(intSecond + 3)})
         Assert.Equal(2, strLines.Count(Function(l) l.StartsWith("PICTURE") AndAlso l.Contains(" 400 20 72 36 ") AndAlso l.EndsWith("dot.png")))
+        ' More records than one read buffer holds.
+        strLines = Run("@f = REPORT(SLIDE=2 TYPE=FORM CELL=Product) SELECT 'P' || g FROM generate_series(1, 30001) g", strLog).Split(CChar(vbLf)).Select(Function(l) l.TrimEnd()).ToArray()
+        Assert.Equal(30001, strLines.Count(Function(l) l = "TEXT Product 20 20 300 40"))
+        Assert.Contains("P30000", strLines)
+        Assert.Contains("P30001", strLines)
     End Sub
 
     <Fact>
@@ -128,5 +141,11 @@ Public Class ReportTests
         Assert.DoesNotContain("z" & vbTab & "9", lstRows)
         lstRows = Block(Run("@c = CHART(SLIDE=3 CHART=1 CELL=A2 RESERVE=2 NODATA=DELRANGE)" & strQuery & " LIMIT 0", strLog), "Trend")
         Assert.Equal({vbTab & "Amount"}, lstRows)
+        lstRows = Block(Run("@c = CHART(SLIDE=3 CHART=1 CELL=A2 GROUP=1)" & strQuery, strLog), "Trend")
+        Assert.Equal({"Apples" & vbTab & "0.00", vbTab & "120.50", "Pears" & vbTab & "-30.00"}, lstRows.Skip(1).Take(3))
+        Assert.Contains("[c]    Success.", strLog)
+        Run("@c = CHART(SLIDE=3 CHART=1 CELL=B1 FILLORDER=COL GROUP=1)" & strQuery, strLog)
+        Assert.Contains("The grouprange of groups should be same as the range in the chart.", strLog)
+        Assert.Contains("[c]    Failure.", strLog)
     End Sub
 End Class

@@ -320,18 +320,18 @@ Namespace PTReport
                     Range(j).BeginCell.Column = Range(j + 1).BeginCell.Column : Range(j).EndCell.Column = Range(j + 1).EndCell.Column
 
                     'to get the position of the j-th group's chart range which contains all the nongroup fields.
-                    For i = 0 To GroupFieldCount(j) - 1
-                        If Range(j).BeginCell.Row = 0 Or Range(j).BeginCell.Row > Cells(CellIdInGroup(j, i)).Row Then
-                            Range(j).BeginCell.Row = Cells(CellIdInGroup(j, i)).Row
+                    For i = 0 To Groups(j).Fields.Count - 1
+                        If Range(j).BeginCell.Row = 0 Or Range(j).BeginCell.Row > Cells(Groups(j).Fields(i).Index).Row Then
+                            Range(j).BeginCell.Row = Cells(Groups(j).Fields(i).Index).Row
                         End If
-                        If Range(j).EndCell.Row = 0 Or Range(j).EndCell.Row < Cells(CellIdInGroup(j, i)).Row Then
-                            Range(j).EndCell.Row = Cells(CellIdInGroup(j, i)).Row
+                        If Range(j).EndCell.Row = 0 Or Range(j).EndCell.Row < Cells(Groups(j).Fields(i).Index).Row Then
+                            Range(j).EndCell.Row = Cells(Groups(j).Fields(i).Index).Row
                         End If
-                        If Range(j).BeginCell.Column = 0 Or Range(j).BeginCell.Column > Cells(CellIdInGroup(j, i)).Column Then
-                            Range(j).BeginCell.Column = Cells(CellIdInGroup(j, i)).Column
+                        If Range(j).BeginCell.Column = 0 Or Range(j).BeginCell.Column > Cells(Groups(j).Fields(i).Index).Column Then
+                            Range(j).BeginCell.Column = Cells(Groups(j).Fields(i).Index).Column
                         End If
-                        If Range(j).EndCell.Column = 0 Or Range(j).EndCell.Column < Cells(CellIdInGroup(j, i)).Column Then
-                            Range(j).EndCell.Column = Cells(CellIdInGroup(j, i)).Column
+                        If Range(j).EndCell.Column = 0 Or Range(j).EndCell.Column < Cells(Groups(j).Fields(i).Index).Column Then
+                            Range(j).EndCell.Column = Cells(Groups(j).Fields(i).Index).Column
                         End If
                     Next
 
@@ -358,8 +358,9 @@ Namespace PTReport
                         Range(j).Width = Range(j).EndCell.Column - Range(j).BeginCell.Column + 1
                     End If
 
-                    'determine the report grouprange is entire row or column.
-                    If Not IsEntireRowOrColumn Then
+                    'determine the report grouprange is entire row or column; a group without one
+                    'keeps the block that its cells make.
+                    If Not IsEntireRowOrColumn And GroupRangeString(j) <> "" Then
                         If FillOrder = ReportBase.FillOrders.ByRows Then
                             If Not Text.RegularExpressions.Regex.IsMatch(GroupRangeString(j), "[a-zA-Z]") Then
                                 IsEntireRowOrColumn = True

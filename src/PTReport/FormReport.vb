@@ -211,10 +211,11 @@ Namespace PTReport
         Private Sub AdjustRange()
             Dim nrc As Integer
 
-            ' Makes one slide per buffered record. Each copy is placed right after the current
-            ' slide, and FillData walks them by SlideIndex + 1.
-            If RecordCountInBuffer > 1 Then
-                For nrc = 1 To RecordCountInBuffer - 1
+            ' Makes one slide per buffered record, and one blank slide more for the next buffer
+            ' when more records follow. Each copy is placed right after the current slide, and
+            ' FillData walks them by SlideIndex + 1.
+            If RecordCountInBuffer > 1 Or Not ReadFinished Then
+                For nrc = 1 To RecordCountInBuffer - IIf(ReadFinished, 1, 0)
                     StartUp.prf.Slide.Duplicate() ' 复制Slide,达到添加Slide的目的
                 Next
             End If
@@ -264,7 +265,7 @@ Namespace PTReport
                                     End If
                                     ' Colouring by sign is skipped when all three colours are
                                     ' equal, which leaves the formatted text's colour as it is.
-                                    If Fields(Groups(c).Fields(j).Index).Type = DataTypes.NumericType And Not (Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).NColor And Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).ZColor) Then
+                                    If Fields(Groups(c).Fields(j).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(i, Groups(c).Fields(j).Index)) And Not (Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).NColor And Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).ZColor) Then
                                         If DataBuffer(i, Groups(c).Fields(j).Index) > 0 Then
                                             .Font.Color.RGB = Cells(Groups(c).Fields(j).Index).PColor
                                         ElseIf DataBuffer(i, Groups(c).Fields(j).Index) < 0 Then
@@ -294,7 +295,7 @@ Namespace PTReport
                                         Else
                                             .Text = CStr(DataBuffer(i, Groups(c).Fields(j).Index))
                                         End If
-                                        If Fields(Groups(c).Fields(j).Index).Type = DataTypes.NumericType And Not (Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).NColor And Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).ZColor) Then
+                                        If Fields(Groups(c).Fields(j).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(i, Groups(c).Fields(j).Index)) And Not (Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).NColor And Cells(Groups(c).Fields(j).Index).PColor = Cells(Groups(c).Fields(j).Index).ZColor) Then
                                             If DataBuffer(i, Groups(c).Fields(j).Index) > 0 Then
                                                 .Font.Color.RGB = Cells(Groups(c).Fields(j).Index).PColor
                                             ElseIf DataBuffer(i, Groups(c).Fields(j).Index) < 0 Then
@@ -309,9 +310,9 @@ Namespace PTReport
                         Next
                     Next
 
-                    ' The next slide is not selected after the last record. The current slide
-                    ' stays on the last filled copy, which the next AdjustRange duplicates.
-                    If i < RecordCountInBuffer - 1 Then
+                    ' After the last record the next slide is selected only when more records
+                    ' follow: it is the blank copy that AdjustRange kept for them.
+                    If i < RecordCountInBuffer - 1 Or Not ReadFinished Then
                         StartUp.prf.Slide = StartUp.prf.Presentation.Slides.Item(StartUp.prf.Slide.SlideIndex + 1)
                     End If
                 Next

@@ -196,7 +196,7 @@ Namespace PTReport
                     strColumnId = Chr(((lngColId - 2) \ 26) + 64) & Chr(lngColId - ((lngColId - 2) \ 26) * 26 + 64 - 1)
                 Else
                     ' Example: column 704 gives "AAA".
-                    strColumnId = Chr(((lngColId - 2) \ 676) + 64) & Chr((lngColId - ((lngColId - 2) \ 676) * 676) \ 26 + 64) & Chr(lngColId - ((lngColId - 2) \ 676) * 676 - ((lngColId - ((lngColId - 2) \ 676) * 676 - 2) \ 26) * 26 + 64 - 1)
+                    strColumnId = Chr(((lngColId - 28) \ 676) + 64) & Chr((lngColId - ((lngColId - 28) \ 676) * 676 - 2) \ 26 + 64) & Chr(lngColId - ((lngColId - 28) \ 676) * 676 - ((lngColId - ((lngColId - 28) \ 676) * 676 - 2) \ 26) * 26 + 64 - 1)
                 End If
             End If
             ' Clearing the column makes the whole address empty, because strRowId is still "".
@@ -473,15 +473,15 @@ Namespace PTReport
                 Range(i).EndCell.Row = Range(i + 1).EndCell.Row
                 Range(i).BeginCell.Column = Range(i + 1).BeginCell.Column
                 Range(i).EndCell.Column = Range(i + 1).EndCell.Column
-                For j = 0 To GroupFieldCount(i) - 1
-                    If Range(i).BeginCell.Row = 0 Or Range(i).BeginCell.Row > Cells(CellIdInGroup(i, j)).Row Then _
-                       Range(i).BeginCell.Row = Cells(CellIdInGroup(i, j)).Row
-                    If Range(i).EndCell.Row = 0 Or Range(i).EndCell.Row < Cells(CellIdInGroup(i, j)).Row Then _
-                       Range(i).EndCell.Row = Cells(CellIdInGroup(i, j)).Row
-                    If Range(i).BeginCell.Column = 0 Or Range(i).BeginCell.Column > Cells(CellIdInGroup(i, j)).Column Then _
-                       Range(i).BeginCell.Column = Cells(CellIdInGroup(i, j)).Column
-                    If Range(i).EndCell.Column = 0 Or Range(i).EndCell.Column < Cells(CellIdInGroup(i, j)).Column Then _
-                       Range(i).EndCell.Column = Cells(CellIdInGroup(i, j)).Column
+                For j = 0 To Groups(i).Fields.Count - 1
+                    If Range(i).BeginCell.Row = 0 Or Range(i).BeginCell.Row > Cells(Groups(i).Fields(j).Index).Row Then _
+                       Range(i).BeginCell.Row = Cells(Groups(i).Fields(j).Index).Row
+                    If Range(i).EndCell.Row = 0 Or Range(i).EndCell.Row < Cells(Groups(i).Fields(j).Index).Row Then _
+                       Range(i).EndCell.Row = Cells(Groups(i).Fields(j).Index).Row
+                    If Range(i).BeginCell.Column = 0 Or Range(i).BeginCell.Column > Cells(Groups(i).Fields(j).Index).Column Then _
+                       Range(i).BeginCell.Column = Cells(Groups(i).Fields(j).Index).Column
+                    If Range(i).EndCell.Column = 0 Or Range(i).EndCell.Column < Cells(Groups(i).Fields(j).Index).Column Then _
+                       Range(i).EndCell.Column = Cells(Groups(i).Fields(j).Index).Column
                 Next j
                 Range(i).Height = Range(i).EndCell.Row - Range(i).BeginCell.Row + 1
                 Range(i).Width = (Range(i).EndCell.Column - Range(i).BeginCell.Column + 1)
@@ -519,7 +519,8 @@ Namespace PTReport
                         Range(i).Width = (Range(i).EndCell.Column - Range(i).BeginCell.Column + 1)
                     End If
                 End If
-                If Not IsEntireRowOrColumn Then
+                ' A group without a group range keeps the block that its cells make.
+                If Not IsEntireRowOrColumn And GroupRangeString(i) <> "" Then
                     If FillOrder = 0 Then
                         If Not Text.RegularExpressions.Regex.IsMatch(GroupRangeString(i), "[a-zA-Z]") Then
                             IsEntireRowOrColumn = True
@@ -710,8 +711,8 @@ Namespace PTReport
                                 If lngIncrement > 0 Then
                                     Datasheet.Range( _
                                         Datasheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column), _
-                                        Datasheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column + lngIncrement - 1)). _
-                                        Delete(XlDeleteShiftDirection.xlShiftUp)
+                                        Datasheet.Cells(Range(0).EndCell.Row, Range(0).BeginCell.Column + lngIncrement - 1)). _
+                                        Delete(XlDeleteShiftDirection.xlShiftToLeft)
                                 End If
                             End If
                         End If

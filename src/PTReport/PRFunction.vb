@@ -276,6 +276,15 @@ Loop1:
                             IsReady = True
                             Exit Sub
                         Else
+                            ' A header still open is a parse error, and the new function starts
+                            ' with nothing of it.
+                            If ParsingStatus <> ParsingFlags.None Then
+                                StartUp.prf.WriteLog(StartUp.prf.LogWriter, "[" & FunctionLabel & "]    " & FunctionString, True)
+                                StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Parse error in [" & FunctionLabel & "].", "Syntax error. Expected "")"" before the next function.")
+                                Initialize()
+                                ReDim GroupString(0 To MaxGroupsCount - 1)
+                                ReDim GroupRangeString(0 To MaxGroupsCount - 1)
+                            End If
                             ParsingStatus = ParsingFlags.FunctionFlag
                         End If
                     End If
@@ -678,7 +687,8 @@ Loop1:
                     iTargetTable = 1
                 End If
 
-                trpInstance.Table = PPTModule.GetTableInSlide(StartUp.prf.Slide, iTargetTable)
+                ' Any other value names the table's shape.
+                trpInstance.Table = If(iTargetTable > 0, PPTModule.GetTableInSlide(StartUp.prf.Slide, iTargetTable), StartUp.prf.Slide.Shapes.Item(ReportName).Table)
                 If trpInstance.Table Is Nothing Then
                     StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Syntax error. The table """ & ReportName & """ in slide """ & SlideNbr & """ does not exist.", "")
                     Exit Function
@@ -739,13 +749,15 @@ Loop1:
                     sqlCmd.CommandText = SQL
                     sqlCmd.CommandTimeout = 0
                     trpInstance.DataReader = sqlCmd.ExecuteReader
-                    trpInstance.Run()
-
-                    ' The reader is closed, if Run left it open, before Using disposes the
-                    ' command.
-                    If trpInstance.DataReader IsNot Nothing Then
-                        If trpInstance.DataReader.IsClosed = False Then trpInstance.DataReader.Close()
-                    End If
+                    Try
+                        trpInstance.Run()
+                    Finally
+                        ' The reader is closed, if Run left it open or failed, before Using
+                        ' disposes the command.
+                        If trpInstance.DataReader IsNot Nothing Then
+                            If trpInstance.DataReader.IsClosed = False Then trpInstance.DataReader.Close()
+                        End If
+                    End Try
                 End Using
 
                 ExecuteTableReport = True
@@ -807,11 +819,13 @@ Loop1:
                     sqlCmd.CommandText = SQL
                     sqlCmd.CommandTimeout = 0
                     frInstance.DataReader = sqlCmd.ExecuteReader
-                    frInstance.Run()
-
-                    If frInstance.DataReader IsNot Nothing Then
-                        If frInstance.DataReader.IsClosed = False Then frInstance.DataReader.Close()
-                    End If
+                    Try
+                        frInstance.Run()
+                    Finally
+                        If frInstance.DataReader IsNot Nothing Then
+                            If frInstance.DataReader.IsClosed = False Then frInstance.DataReader.Close()
+                        End If
+                    End Try
                 End Using
 
                 ExecuteFormReport = True
@@ -845,6 +859,7 @@ Loop1:
             Dim xlWorkbook As Microsoft.Office.Interop.Excel.Workbook = Nothing
             Dim iTargetChart As Short
             Dim iTarget As Short
+            Dim blnFilled As Boolean = True
 
             ExecuteExcelChart = False
 
@@ -869,7 +884,8 @@ Loop1:
                     iTargetChart = 1
                 End If
 
-                shpChart = PPTModule.GetChartInSlide(StartUp.prf.Slide, iTargetChart)
+                ' Any other value names the chart's shape.
+                shpChart = If(iTargetChart > 0, PPTModule.GetChartInSlide(StartUp.prf.Slide, iTargetChart), StartUp.prf.Slide.Shapes.Item(ReportName).Chart)
 
                 If shpChart Is Nothing Then
                     StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Syntax error. The chart """ & ReportName & """ in slide """ & SlideNbr & """ does not exist.", "")
@@ -964,11 +980,12 @@ Loop1:
                         xlChartInstance.DataReader = sqlCmd.ExecuteReader()
 
                         ' A failure while filling is logged here, so the chart is still refreshed
-                        ' and Excel is still quit.
+                        ' and Excel is still quit, and the function then fails.
                         Try
                             xlChartInstance.Run()
                         Catch ex2 As Exception
                             StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Failed to execute Excel Chart function.", ex2.Message)
+                            blnFilled = False
                         End Try
 
                         shpChart.Refresh()
@@ -985,7 +1002,7 @@ Loop1:
 
                 End With
 
-                ExecuteExcelChart = True
+                ExecuteExcelChart = blnFilled
 
             Catch ex As Exception
                 StartUp.prf.WriteErrLog(StartUp.prf.LogWriter, "Failed to execute Excel Chart function.", ex.Message)

@@ -326,7 +326,7 @@ nextLoop:
         'Log the String
         Try
             If blnTime Then
-                logWriter.WriteLine("[" & Today.ToString("yyyyMMdd") & " " & TimeOfDay.ToString("hh:mm:ss") & "]    " & strLine)
+                logWriter.WriteLine("[" & Today.ToString("yyyyMMdd") & " " & TimeOfDay.ToString("HH:mm:ss") & "]    " & strLine)
             Else
                 logWriter.WriteLine(strLine)
             End If

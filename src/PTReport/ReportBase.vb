@@ -242,8 +242,9 @@ Public MustInherit Class ReportBase
 
         For k = 0 To dataGroups.Count - 2
             For j = 0 To dataGroups(k).Fields.Count - 1
-                If dataReader.GetValue(dataGroups(k).Fields(j).Index) <>
-                    FieldValueForGroup(dataGroups(k).Fields(j).Index) Then
+                ' A null is compared as the empty string that is stored for it.
+                If Not Object.Equals(IIf(dataReader.IsDBNull(dataGroups(k).Fields(j).Index), "", dataReader.GetValue(dataGroups(k).Fields(j).Index)),
+                    FieldValueForGroup(dataGroups(k).Fields(j).Index)) Then
                     Return CShort(k)
                 End If
             Next j
@@ -375,10 +376,9 @@ Public MustInherit Class ReportBase
                     Exit For
                 End If
             Next j
-            ' Entries after the first blank one are dropped. The loop below stops at that blank
-            ' entry.
+            ' The first blank entry and those after it are dropped.
             If j < GroupString.Count Then
-                ReDim Preserve GroupString(j)
+                ReDim Preserve GroupString(j - 1)
             End If
 
             ReDim Groups(GroupString.Count)  'Groups(Groups.Count - 1) is for non group fields. 

@@ -413,7 +413,8 @@ Friend Class TableReport
                 Range(Index).Width = Range(Index).EndCell.Column - Range(Index).BeginCell.Column + 1
             End If
 
-            If Not IsEntireRowOrColumn Then
+            ' A group without a group range keeps the block that its cells make.
+            If Not IsEntireRowOrColumn And GroupRangeString(Index) <> "" Then
                 If FillOrder = FillOrders.ByRow Then
                     If Not Regex.IsMatch(GroupRangeString(Index), "[a-zA-Z]") Then
                         IsEntireRowOrColumn = True
@@ -1248,8 +1249,9 @@ Friend Class TableReport
                             End If
 
                             ' Colours are set only when the three template colours are not all
-                            ' equal. Otherwise the cell keeps the font colour it already has.
-                            If (Fields(FieldIndex).Type = DataTypes.NumericType And Not (Cells(FieldIndex).PColor = Cells(FieldIndex).NColor And Cells(FieldIndex).PColor = Cells(FieldIndex).ZColor)) Then
+                            ' equal, and only for a number, so a null ("") is not compared.
+                            ' Otherwise the cell keeps the font colour it already has.
+                            If (Fields(FieldIndex).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndexBase + Index, FieldIndex)) And Not (Cells(FieldIndex).PColor = Cells(FieldIndex).NColor And Cells(FieldIndex).PColor = Cells(FieldIndex).ZColor)) Then
                                 If DataBuffer(RecordIndexBase + Index, FieldIndex) > 0 Then
                                     TxtRg.Font.Color.RGB = Cells(FieldIndex).PColor
                                 ElseIf DataBuffer(RecordIndexBase + Index, FieldIndex) < 0 Then
@@ -1282,7 +1284,7 @@ Friend Class TableReport
                                 TxtRg.Text = DataBuffer(RecordIndexBase + Index, FieldIndex)
                             End If
 
-                            If (Fields(FieldIndex).Type = DataTypes.NumericType And Not (Cells(FieldIndex).PColor = Cells(FieldIndex).NColor And Cells(FieldIndex).PColor = Cells(FieldIndex).ZColor)) Then
+                            If (Fields(FieldIndex).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndexBase + Index, FieldIndex)) And Not (Cells(FieldIndex).PColor = Cells(FieldIndex).NColor And Cells(FieldIndex).PColor = Cells(FieldIndex).ZColor)) Then
                                 If DataBuffer(RecordIndexBase + Index, FieldIndex) > 0 Then
                                     TxtRg.Font.Color.RGB = Cells(FieldIndex).PColor
                                 ElseIf DataBuffer(RecordIndexBase + Index, FieldIndex) < 0 Then
@@ -1404,7 +1406,7 @@ Friend Class TableReport
                             Else
                                 TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
                             End If
-                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And _
+                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
                                 Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
                                     Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
 
@@ -1445,7 +1447,7 @@ Friend Class TableReport
                                 Else
                                     TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
                                 End If
-                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And _
+                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
                                     Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
                                         Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
 
@@ -1477,7 +1479,32 @@ Friend Class TableReport
                     If IsImageField(Groups(GroupColumn).Fields(FieldIndex).Index) Then
                         AddImageFile(prf.Slide, Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape, DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), ImageFormat(Groups(GroupColumn).Fields(FieldIndex).Index))
                     Else
-                        Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                        If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format = "" Then
+                            Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                        Else
+                            ' The template text, cleared from the cell, is the format, as by row.
+                            Dim TxtRg As PowerPoint.TextRange
+                            TxtRg = Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange
+                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
+                               Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
+                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
+                            Else
+                                TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                            End If
+                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
+                                Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
+                                    Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
+
+                                If DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) > 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor
+                                ElseIf DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) < 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor
+                                Else
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor
+                                End If
+                            End If
+                            TxtRg = Nothing
+                        End If
                     End If
                 Next
 
@@ -1493,7 +1520,7 @@ Friend Class TableReport
                                 TxtRg = Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange
                                 TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
 
-                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And _
+                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
                                     Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
                                     Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
 
