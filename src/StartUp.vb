@@ -11,7 +11,7 @@ Module StartUp
   ''' <summary>
   ''' Limits both the "-Un"/"-Pn" slot numbers and the count of positional parameter values.
   ''' </summary>
-  Public Const MaxSQLsCount As Short = 10  'The Maxsmight count of sql objects allowed in a report
+  Public Const MaxSQLsCount As Short = 10  'The maximum count of sql objects allowed in a report
 
   '2017/12/4 added
   Public Const FileNameOfInstallationDate As String = "wdrctl.dll"
@@ -154,7 +154,6 @@ CheckPrinters_ExitHandler:
   ''' </summary>
   <STAThread()> _
   Public Sub Main(ByVal cmdArgs() As String)
-    Dim strPara As String
     Dim prfFileName As String
     Dim strTmp As String
     Dim i As Short
@@ -167,19 +166,18 @@ CheckPrinters_ExitHandler:
     strTmp = ""
     k = 0
     i = 0
-    ' Each array has one slot per data source or parameter, matching MaxSQLsCount (indexes 0 to
-    ' 9).
-    ReDim blnChangeResource(9)
-    ReDim UserNames(9)
-    ReDim Passwords(9)
-    ReDim ParameterValues(9)
+    ' Each array has one slot per data source or parameter, MaxSQLsCount in all.
+    ReDim blnChangeResource(MaxSQLsCount - 1)
+    ReDim UserNames(MaxSQLsCount - 1)
+    ReDim Passwords(MaxSQLsCount - 1)
+    ReDim ParameterValues(MaxSQLsCount - 1)
     'Initialize the password array
-    For i = 0 To 9
+    For i = 0 To MaxSQLsCount - 1
       blnChangeResource(i) = False
       UserNames(i) = ""
       Passwords(i) = ""
     Next i
-    For i = 0 To 9
+    For i = 0 To MaxSQLsCount - 1
       ParameterValues(i) = ""
     Next
     'Check the parameters
@@ -197,7 +195,7 @@ CheckPrinters_ExitHandler:
           If (i + 1) < cmdArgs.Length Then
             If IsNumeric(cmdArgs(i + 1)) Then
               recordIntervalInLog = CDbl(cmdArgs(i + 1))
-              i = CType(i + 1, Short)
+              i += 1
             Else
               recordIntervalInLog = 0.1
             End If
@@ -213,7 +211,7 @@ CheckPrinters_ExitHandler:
             ' "-U" with no digits fills slot 0, the same as "-U1". "-U3" fills slot 2. "-U0" gives
             ' -1 and "-U11" gives 10, and both are skipped below. The regex allows at most two
             ' digits, so CShort cannot overflow.
-            intIndex = CShort(CShort(strTmp) - 1)
+            intIndex = CShort(strTmp) - 1
           End If
           If intIndex >= 0 And intIndex < MaxSQLsCount Then
             ' A "-U"/"-P" flag given as the last argument has no value, so it is ignored and its
@@ -221,7 +219,7 @@ CheckPrinters_ExitHandler:
             If (i + 1) < cmdArgs.Length Then
               blnChangeResource(intIndex) = True
               UserNames(intIndex) = cmdArgs(i + 1)
-              i = CType(i + 1, Short)
+              i += 1
             End If
           End If
         ElseIf Regex.IsMatch(cmdArgs(i), "^-[P|p]\d{0,2}$") Then
@@ -230,25 +228,25 @@ CheckPrinters_ExitHandler:
           If strTmp = "" Then
             intIndex = 0
           Else
-            intIndex = CShort(CShort(strTmp) - 1)
+            intIndex = CShort(strTmp) - 1
           End If
           If intIndex >= 0 And intIndex < MaxSQLsCount Then
             If (i + 1) < cmdArgs.Length Then
               blnChangeResource(intIndex) = True
               Passwords(intIndex) = cmdArgs(i + 1)
-              i = CType(i + 1, Short)
+              i += 1
             End If
           End If
         Else
           If prfFileName = "" Then
             ' The path is resolved to a full path against the current directory. Whether the file
             ' exists is only checked later, in command line mode.
-            prfFileName = (My.Computer.FileSystem.GetFileInfo(cmdArgs(i))).FullName
+            prfFileName = My.Computer.FileSystem.GetFileInfo(cmdArgs(i)).FullName
           Else
             Exit While
           End If
         End If
-        i = CType(i + 1, Short)
+        i += 1
       End While
       k = 0
       ' The first loop stops on the second non-flag argument without consuming it. From there
@@ -257,10 +255,9 @@ CheckPrinters_ExitHandler:
       ' and k = 2. Any values past the tenth are dropped.
       While (i <= cmdArgs.Length - 1) And (k < MaxSQLsCount)
         ParameterValues(k) = cmdArgs(i)
-        i = CType(i + 1, Short)
-        k = CType(k + 1, Short)
+        i += 1
+        k += 1
       End While
-      intIndex = k
     End If
     'Check evaluation version expiration
     Try

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports Microsoft.VisualBasic.strings
+Imports Microsoft.VisualBasic.Strings
 Imports System.Security.Cryptography
 Module StringPro
     Public Const gstrSEP_DIR As String = "\"
@@ -15,7 +15,7 @@ Module StringPro
     '
     Public Function strGetLine(ByRef strSentence As String, _
                                ByRef lngPostion As Integer) As String
-        Dim ptrSave As Integer, ptrFirst As Integer
+        Dim ptrSave As Integer
         Dim ptrLast  As Integer, strChar As String, strLine As String
         Dim endPtr As Integer
 
@@ -78,7 +78,6 @@ Module StringPro
     Public Function strClipped(ByRef strStr As String) As String
         Dim strChar As String
         Dim pos As Integer
-        Dim strRet As String
 
         pos = 1
         Do
@@ -104,8 +103,7 @@ Module StringPro
             End If
         Loop
 
-        strRet = Left(strStr, pos)
-        Return strRet
+        Return Left(strStr, pos)
     End Function
 
     '-------------------------------------------------------------------------------
@@ -167,11 +165,9 @@ Module StringPro
     Public Function strGetWordBySymbol(ByRef strSentence As String, _
                                        ByRef lngPostion As Integer, _
                                        ByRef blnQuotation As Boolean) As String
-        Dim strWord As String, strChar As String, strTemp As String
+        Dim strChar As String, strTemp As String
         Dim blnIsInsideOfQuotation As Boolean
-        Dim retStr As String
 
-        strWord = ""
         SkipSpace(strSentence, lngPostion)
         strTemp = ""
         blnIsInsideOfQuotation = False
@@ -324,8 +320,7 @@ Module StringPro
             lngPostion = lngPostion + 1
         Loop
 
-        retStr = strTemp
-        Return retStr
+        Return strTemp
     End Function
 
     Public Function strGetWordInCmdLine(ByRef strSentence As String, _
@@ -336,7 +331,6 @@ Module StringPro
         Dim strChar As String
         Dim strTemp As String
         Dim blnIsInsideOfQuotation As Boolean
-        Dim strRet As String
 
         strWord = ""
         SkipSpace(strSentence, lngPostion)
@@ -400,8 +394,7 @@ Module StringPro
             lngPostion = lngPostion + 1
         Loop
 
-        strRet = strTemp
-        Return strRet
+        Return strTemp
     End Function
     '-------------------------------------------------------------------------------
     Public Function IsUNCName(ByVal strPathName As String) As Short
@@ -534,9 +527,8 @@ Module StringPro
 
     '-------------------------------------------------------------------------------
     Public Function MakePathAux(ByVal strDirName As String) As Boolean
-        Dim lngPos, lngPos2 As Short
-        Dim strDir As String
-        Dim tempstr As String
+        Dim lngPos As Short
+        Dim strFolder As String
 
         Try
 
@@ -556,17 +548,15 @@ Module StringPro
             lngPos = 0
             ' The first separator is skipped before the loop, so the leading part (such as "C:")
             ' is never created. Folders are then created shallowest first.
-            lngPos2 = InStr(lngPos + 1, strDirName, "\")
-            lngPos = lngPos2
+            lngPos = InStr(lngPos + 1, strDirName, "\")
             ' A network path also skips its server, so the loop starts at "\\server\share".
             If Left(strDirName, 2) = "\\" Then lngPos = InStr(3, strDirName, "\")
             Do
-                lngPos2 = InStr(lngPos + 1, strDirName, "\")
-                lngPos = lngPos2
+                lngPos = InStr(lngPos + 1, strDirName, "\")
                 If lngPos > 0 Then
-                    tempstr = Left(strDirName, lngPos2 - 1)
-                    If Not My.Computer.FileSystem.DirectoryExists(tempstr) Then
-                        My.Computer.FileSystem.CreateDirectory(tempstr)
+                    strFolder = Left(strDirName, lngPos - 1)
+                    If Not My.Computer.FileSystem.DirectoryExists(strFolder) Then
+                        My.Computer.FileSystem.CreateDirectory(strFolder)
                     End If
                 End If
             Loop Until lngPos = 0
