@@ -1,4 +1,3 @@
-Imports System.Windows.Forms.Form
 ''' <summary>
 ''' MDI child that edits the preference text held in prf. Its Edit and Report menus and toolbar
 ''' buttons are merged into the main form by MergeIndex. One FindForm is created per editor and
@@ -375,11 +374,11 @@ Public Class EditForm
     End Sub
 
     Private Sub mnuEditFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditFindNext.Click
-        Dim parentForm As FindForm = CType(Me.GetOwnedForm("FindForm"), FindForm)
+        Dim frmFind As FindForm = CType(Me.GetOwnedForm("FindForm"), FindForm)
 
-        If Not (parentForm Is Nothing) Then
+        If Not (frmFind Is Nothing) Then
 
-            With parentForm
+            With frmFind
                 If (.txtFindWhat.Text = "") Or (txtEdit.Text = "") Then Exit Sub
 
                 ' The direction is the combo index: 0 searches down and 1 searches up. Any other
@@ -423,7 +422,7 @@ Public Class EditForm
 
     Private Sub mnuEditGoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditGoto.Click, btnGoto.Click
         Dim f As New GoToForm
-        f.Owner = CType(Me, Form)
+        f.Owner = Me
         f.ShowDialog()
         f.Dispose()
     End Sub
@@ -432,7 +431,7 @@ Public Class EditForm
         Dim frm As New ConfigurationForm
         Dim frmMain As MainForm
         If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ' Enable the toolbar button
+            ' Enable the File menu items
             frmMain = CType(Me.MdiParent, MainForm)
             If Not frmMain Is Nothing Then
                 With frmMain
@@ -455,7 +454,7 @@ Public Class EditForm
 
     Private Sub mnuReportRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportRun.Click, btnRun.Click
         frmRun = New RunForm()
-        frmRun.Owner = CType(Me, Form)
+        frmRun.Owner = Me
         frmRun.ShowDialog()
     End Sub
 
@@ -493,7 +492,7 @@ Public Class EditForm
 
     Private Sub EditForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim frmMain As MainForm
-        Dim frmEdit As FindForm
+        Dim frmFind As FindForm
 
         frmMain = CType(Me.MdiParent, MainForm)
         If Not frmMain Is Nothing Then
@@ -510,10 +509,10 @@ Public Class EditForm
         prf.PrfFileName = ""
         prf.Initialize()
 
-        frmEdit = GetOwnedForm("FindForm")
-        If Not frmEdit Is Nothing Then
+        frmFind = GetOwnedForm("FindForm")
+        If Not frmFind Is Nothing Then
             ' The FindForm belongs to this editor and closes with it.
-            frmEdit.Close()
+            frmFind.Close()
         End If
     End Sub
 
@@ -536,7 +535,7 @@ Public Class EditForm
         ' designer font.
         Try
             Dim frmMain As MainForm
-            Dim frmEdit As FindForm
+            Dim frmFind As FindForm
             Dim sFontName As String
             Dim nFontSize As Short
 
@@ -550,10 +549,10 @@ Public Class EditForm
             ' Merge the ToolStrip (we'll revert the merge when our form closes)
             ToolStripManager.Merge(Me.ToolStrip, frmMain.ToolStrip)
             ' create a find form object
-            frmEdit = New FindForm
+            frmFind = New FindForm
             ' Making this form the owner lets GetOwnedForm("FindForm") locate the find window
             ' later.
-            frmEdit.Owner = CType(Me, Form)
+            frmFind.Owner = Me
 
             ' The form is placed at the top-left of the MDI client before ResetSize fills the
             ' rest.
@@ -564,7 +563,7 @@ Public Class EditForm
 
             ' The current font name is the default, so a missing setting keeps the designer font.
             sFontName = RegKey.GetSettingString( _
-                            &H80000001, _
+                            RegKey.HKEY_CURRENT_USER, _
                             "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & _
                             "\Options", _
                             "FontName", _
@@ -572,7 +571,7 @@ Public Class EditForm
             ' CShort rounds the current point size to a whole number for the default, so 9.0
             ' points gives 9.
             nFontSize = RegKey.GetSettingNumeric( _
-                            &H80000001, _
+                            RegKey.HKEY_CURRENT_USER, _
                             "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & _
                             "\Options", _
                             "FontSize", _

@@ -45,16 +45,16 @@ Module FileConverter
     End Function
 
     Friend Function LoadConverter(ByVal strFileName As String, ByRef converters() As FileFormatInfoStruct) As Boolean
-        Dim t As System.IO.StreamReader = Nothing
+        Dim objReader As System.IO.StreamReader = Nothing
         Dim elements() As String
         Dim intLoop As Short = 0
         Dim success As Boolean = False
 
         Try
             ' read the values from each line of the text file
-            t = New System.IO.StreamReader(strFileName)
-            Do While Not t.EndOfStream
-                Dim strLine As String = t.ReadLine
+            objReader = New System.IO.StreamReader(strFileName)
+            Do While Not objReader.EndOfStream
+                Dim strLine As String = objReader.ReadLine
                 strLine = strLine.Trim
                 If strLine = "" Then Continue Do
                 elements = Split(strLine, vbTab)
@@ -90,7 +90,7 @@ Module FileConverter
         Finally
             ' Redim this array so we know how many converters were found
             ReDim Preserve converters((intLoop - 1))
-            If t IsNot Nothing Then t.Close()
+            If objReader IsNot Nothing Then objReader.Close()
         End Try
 
         Return success

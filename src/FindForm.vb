@@ -21,7 +21,7 @@ Friend Class FindForm
         If editor IsNot Nothing Then
             ' The index doubles as the direction code: 0 is "Down" and 1 is "Up", in item order,
             ' so reordering the items flips the direction.
-            If Not editor.FindString(txtFindWhat.Text, CType(cboDirection.SelectedIndex, Short), chkMatchCase.Checked, chkWholeWord.Checked, chkWrap.Checked) Then
+            If Not editor.FindString(txtFindWhat.Text, cboDirection.SelectedIndex, chkMatchCase.Checked, chkWholeWord.Checked, chkWrap.Checked) Then
                 MsgBox("Search text is not found.", MsgBoxStyle.Information, My.Application.Info.ProductName)
             End If
         End If
@@ -32,7 +32,7 @@ Friend Class FindForm
         If txtFindWhat.Text = "" Then Exit Sub
         Dim editor As EditForm = CType(Owner, EditForm)
         If editor IsNot Nothing Then
-            If Not editor.ReplaceString(txtFindWhat.Text, txtReplaceWith.Text, CType(cboDirection.SelectedIndex, Short), chkMatchCase.Checked, chkWholeWord.Checked, chkWrap.Checked) Then
+            If Not editor.ReplaceString(txtFindWhat.Text, txtReplaceWith.Text, cboDirection.SelectedIndex, chkMatchCase.Checked, chkWholeWord.Checked, chkWrap.Checked) Then
                 MsgBox("Search text is not found.", MsgBoxStyle.Information, My.Application.Info.ProductName)
             End If
         End If

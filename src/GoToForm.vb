@@ -10,10 +10,10 @@ Friend Class GoToForm
 		Dim i As Short
 		Dim curPos As Integer
 		Dim linePos As Integer
-		Dim found As Boolean
+		Dim blnInComment As Boolean
 		
 		curPos = 1
-		found = False
+		blnInComment = False
 		Me.txtFunction.Text = ""
 		Me.txtLine.Text = ""
 		Me.lstFunction.Items.Clear()
@@ -28,7 +28,7 @@ Friend Class GoToForm
 		Do While curPos <= strText.Length
 			' Zero-based offset of this line's start, used later as the editor's SelectionStart.
 			idx = curPos - 1
-			Dim tStr As String = PTReportGen.StringPro.strGetLine(strText, curPos)
+			Dim strLine As String = PTReportGen.StringPro.strGetLine(strText, curPos)
 			
 			
 			LineCount = LineCount + 1
@@ -43,34 +43,34 @@ Friend Class GoToForm
 			End If
 			
 			linePos = 1
-			If found Then
-				PTReportGen.StringPro.SkipComment(tStr, linePos, found)
-				If Not found Then
+			If blnInComment Then
+				PTReportGen.StringPro.SkipComment(strLine, linePos, blnInComment)
+				If Not blnInComment Then
 					GoTo NextLine
 				End If
 			Else
-				PTReportGen.StringPro.SkipSpace(tStr, linePos)
+				PTReportGen.StringPro.SkipSpace(strLine, linePos)
 				
 				' A label line starts with "@" after leading spaces. Its name is the text before
 				' the first "=". Such a line without "=" is skipped.
-				If Mid(tStr, linePos, 1) = "@" Then
-                    i = InStr(1, tStr, "=", CompareMethod.Binary)
+				If Mid(strLine, linePos, 1) = "@" Then
+                    i = InStr(1, strLine, "=", CompareMethod.Binary)
 					If i > 0 Then
-                        lstFunction.Items.Add(Trim(tStr.Substring(0, IIf(i - 1 > tStr.Length, tStr.Length, i - 1))))
+                        lstFunction.Items.Add(Trim(strLine.Substring(0, IIf(i - 1 > strLine.Length, strLine.Length, i - 1))))
                         lstFunctionPos.Items.Add(CStr(idx))
 											
 					End If
 					GoTo NextLine
 				End If
 				
-				Do While linePos <= Len(tStr)
-					Dim Symbol As String = PTReportGen.StringPro.strGetWordBySymbol(tStr, linePos, True)
+				Do While linePos <= Len(strLine)
+					Dim Symbol As String = PTReportGen.StringPro.strGetWordBySymbol(strLine, linePos, True)
 					
 					If Symbol = "/*" Then
-						found = True
+						blnInComment = True
 					ElseIf Symbol = "*/" Then 
-						If found Then
-							found = False
+						If blnInComment Then
+							blnInComment = False
 						End If
 					End If
 				Loop
@@ -91,13 +91,13 @@ NextLine:
 	
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click, lstFunction.DoubleClick
-		Dim tmpForm As PTReportGen.EditForm
+		Dim frmEdit As PTReportGen.EditForm
 		Dim i As Short
-		Dim TempLineCount As Integer
+		Dim intLineNumber As Integer
 		
-        tmpForm = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
+        frmEdit = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
 		
-		If tmpForm Is Nothing Then Exit Sub
+		If frmEdit Is Nothing Then Exit Sub
 		
 		Select Case tabGoTo.SelectedIndex
 			Case 0 ' Function
@@ -115,8 +115,8 @@ NextLine:
 						i = Me.lstFunction.SelectedIndex
 					End If
 				End If
-				tmpForm.txtEdit.SelectionStart = lstFunctionPos.Items(i)
-				tmpForm.txtEdit.SelectionLength = 0
+				frmEdit.txtEdit.SelectionStart = lstFunctionPos.Items(i)
+				frmEdit.txtEdit.SelectionLength = 0
 			Case 1 ' Goto Line
 				If IsNumeric(Me.txtLine.Text) = False Then
                     MsgBox("Please input a valid line number.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Application.Info.ProductName)
@@ -126,16 +126,16 @@ NextLine:
 				
 				' A number past the integer range is held just outside the lines, so it gets the
 				' out-of-range message.
-				TempLineCount = CInt(Math.Min(Math.Max(CDbl(Me.txtLine.Text), 0), LineCount + 1))
-				If TempLineCount < 1 Or TempLineCount > LineCount Then
+				intLineNumber = CInt(Math.Min(Math.Max(CDbl(Me.txtLine.Text), 0), LineCount + 1))
+				If intLineNumber < 1 Or intLineNumber > LineCount Then
                     MsgBox("Line number out of range.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Application.Info.ProductName)
 					Me.txtLine.Focus()
 					Exit Sub
 				End If
 				' Line numbers typed by the user are 1-based. GetFirstCharIndexFromLine is
 				' 0-based.
-				tmpForm.txtEdit.SelectionStart = tmpForm.txtEdit.GetFirstCharIndexFromLine(TempLineCount - 1)
-				tmpForm.txtEdit.SelectionLength = 0
+				frmEdit.txtEdit.SelectionStart = frmEdit.txtEdit.GetFirstCharIndexFromLine(intLineNumber - 1)
+				frmEdit.txtEdit.SelectionLength = 0
 		End Select
 		Me.Close()
 	End Sub
@@ -152,15 +152,15 @@ NextLine:
 	
 	
 	Private Sub GoToForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		Dim tmpForm As PTReportGen.EditForm
+		Dim frmEdit As PTReportGen.EditForm
 
         ' Mono's ShowDialog makes the main window the owner; its active child is the editor.
-        tmpForm = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
+        frmEdit = If(TryCast(Me.Owner, PTReportGen.EditForm), Me.Owner.ActiveMdiChild)
 		
-		If Not (tmpForm Is Nothing) Then
+		If Not (frmEdit Is Nothing) Then
 			' The extra parentheses pass a copy, so the ByRef parameter cannot change the editor
 			' text.
-			AddGoToInfo((tmpForm.txtEdit.Text))
+			AddGoToInfo((frmEdit.txtEdit.Text))
 			
 			Select Case tabGoTo.SelectedIndex
 				Case 0

@@ -325,7 +325,6 @@ Module PPTModule
     ''' "A": "AA".
     ''' </summary>
     Friend Function GetSheetCellAddress(ByVal lngRowId As Integer, ByVal lngColId As Integer) As String
-        Dim strColId As String = "", strRowId As String = ""
         If lngColId = 0 Then
             GetSheetCellAddress = ""
         Else
@@ -404,8 +403,8 @@ Module PPTModule
     ''' section, and missing sections reuse the first colour.
     ''' </summary>
     Public Sub GetTextRangeColor(ByRef pptTextRange As PowerPoint.TextRange, ByRef lngColor1 As Integer, ByRef lngColor2 As Integer, ByRef lngColor3 As Integer)
-        Dim intLen As Integer, i As Integer, iPos1 As Integer, iPos2 As Integer
-        Dim s As String, intIIf As Integer
+        Dim i As Integer, iPos1 As Integer, iPos2 As Integer
+        Dim s As String, intLen As Integer
         With pptTextRange
             s = .Text
             For i = 1 To Len(s)
@@ -427,14 +426,14 @@ Module PPTModule
                     lngColor1 = .Font.Color.RGB
                     ' Lengths are clamped at 0 so that an empty section does not pass a negative
                     ' count to Characters.
-                    intIIf = CInt(IIf(iPos2 - iPos1 - 1 > 0, iPos2 - iPos1 - 1, 0))
-                    lngColor2 = .Characters(iPos1 + 1, intIIf).Font.Color.RGB
-                    intIIf = CInt(IIf(Len(s) - iPos2 > 0, Len(s) - iPos2, 0))
-                    lngColor3 = .Characters(iPos2 + 1, intIIf).Font.Color.RGB
+                    intLen = CInt(IIf(iPos2 - iPos1 - 1 > 0, iPos2 - iPos1 - 1, 0))
+                    lngColor2 = .Characters(iPos1 + 1, intLen).Font.Color.RGB
+                    intLen = CInt(IIf(Len(s) - iPos2 > 0, Len(s) - iPos2, 0))
+                    lngColor3 = .Characters(iPos2 + 1, intLen).Font.Color.RGB
                 Else
                     lngColor1 = .Font.Color.RGB
-                    intIIf = CInt(IIf(Len(s) - iPos1 > 0, Len(s) - iPos1, 0))
-                    lngColor2 = .Characters(iPos1 + 1, intIIf).Font.Color.RGB
+                    intLen = CInt(IIf(Len(s) - iPos1 > 0, Len(s) - iPos1, 0))
+                    lngColor2 = .Characters(iPos1 + 1, intLen).Font.Color.RGB
                     lngColor3 = lngColor1
                 End If
             Else
