@@ -15,7 +15,7 @@ Friend Class ConfigurationForm
 	Private FileChanged As Boolean = False    'Indicates whether the file has been changed
 	
 	Private Sub CheckFileType()
-		Dim udtExtension() As String
+		Dim strExtensions() As String
 		Dim intI As Short
 		Dim strFileName As String
 		Dim strExtension As String
@@ -41,12 +41,12 @@ Friend Class ConfigurationForm
                     ' already ending in any of them is kept; otherwise the first one replaces the
                     ' extension. Example: with "ppt pot", "out.pot" stays and "out.pdf" becomes
                     ' "out.ppt".
-                    udtExtension = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
-                    For intI = 0 To UBound(udtExtension)
-                        If strExtension = "." & udtExtension(intI) Then Exit Sub
+                    strExtensions = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
+                    For intI = 0 To UBound(strExtensions)
+                        If strExtension = "." & strExtensions(intI) Then Exit Sub
                     Next intI
 
-                    txtReportFile.Text = strFileName & IIf(udtExtension(0) <> "", "." & udtExtension(0), "")
+                    txtReportFile.Text = strFileName & IIf(strExtensions(0) <> "", "." & strExtensions(0), "")
                 Else
                     ' The default type copies the template's extension. If the template box is
                     ' empty, GetFileInfo throws and the catch below leaves the report name
@@ -104,9 +104,9 @@ Friend Class ConfigurationForm
 
         ' Provider codes: 1 OleDb, 2 SqlClient, 3 OracleClient, anything else Odbc.
         Select Case intDSProvider
-            Case 1 : strDSProvider = "System.Data.OleDb"
-            Case 2 : strDSProvider = "System.Data.SqlClient"
-            Case 3 : strDSProvider = "System.Data.OracleClient"
+            Case Provider.OleDB : strDSProvider = "System.Data.OleDb"
+            Case Provider.SqlClient : strDSProvider = "System.Data.SqlClient"
+            Case Provider.OracleClient : strDSProvider = "System.Data.OracleClient"
             Case Else : strDSProvider = "System.Data.Odbc"
         End Select
 
@@ -157,7 +157,7 @@ Friend Class ConfigurationForm
 
     Private Sub EnableDataSourceButtons()
         'Control the status of command buttons for data source
-        cmdAddDS.Enabled = (lstDataSource.Items.Count < 10)
+        cmdAddDS.Enabled = (lstDataSource.Items.Count < PrfFile.MaxDataSourcesCount)
         cmdModifyDS.Enabled = (lstDataSource.SelectedIndex >= 0)
         cmdDeleteDS.Enabled = (lstDataSource.SelectedIndex >= 0)
         cmdTestDS.Enabled = (lstDataSource.SelectedIndex >= 0)
@@ -165,7 +165,7 @@ Friend Class ConfigurationForm
 
     Private Sub EnableParameterButtons()
         'Control the status of command buttons for parameters
-        cmdAddPara.Enabled = (lstParameter.Items.Count < 10)
+        cmdAddPara.Enabled = (lstParameter.Items.Count < PrfFile.MaxParametersCount)
         cmdModifyPara.Enabled = (lstParameter.SelectedIndex >= 0)
         cmdDeletePara.Enabled = (lstParameter.SelectedIndex >= 0)
     End Sub
@@ -208,7 +208,7 @@ Friend Class ConfigurationForm
         If lstDataSource.SelectedIndex < 0 Then Exit Sub
 
         If MsgBox("Do you want to delete the data source?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName) = MsgBoxResult.Yes Then
-            intI = CShort(lstDataSource.SelectedIndex)
+            intI = lstDataSource.SelectedIndex
             ' lstDSUser, lstDSPassword, lstDSConString and lstDSProvider are hidden lists kept
             ' index-aligned with lstDataSource, so every add or delete must touch all five at the
             ' same index. The index is read before any removal because removing from lstDataSource
@@ -234,7 +234,7 @@ Friend Class ConfigurationForm
         If lstParameter.SelectedIndex < 0 Then Exit Sub
 
         If MsgBox("Do you want to delete the parameter?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName) = MsgBoxResult.Yes Then
-            intI = CShort(lstParameter.SelectedIndex)
+            intI = lstParameter.SelectedIndex
             ' lstParaTitle and lstParaDefault are hidden lists index-aligned with lstParameter, so
             ' all three must change together.
             lstParaTitle.Items.RemoveAt(intI)
@@ -277,7 +277,7 @@ Friend Class ConfigurationForm
             If Not CheckConfiguration() Then Exit Sub
 
             'Save the data source
-            StartUp.prf.EncryptedPassword = CBool(IIf(chkEncryptPwd.CheckState = CheckState.Checked, True, False))
+            StartUp.prf.EncryptedPassword = chkEncryptPwd.CheckState = CheckState.Checked
             ' ReDim without Preserve replaces all four arrays, so earlier entries are dropped.
             ' With no data sources the bounds are 0 To -1, which gives an empty array.
             ReDim StartUp.prf.DataSources(0 To lstDataSource.Items.Count - 1)
@@ -293,7 +293,7 @@ Friend Class ConfigurationForm
                     StartUp.prf.DataSources(intI).User = lstDSUser.Items(intI)
                     StartUp.prf.DataSources(intI).Password = lstDSPassword.Items(intI)
                     StartUp.prf.DataSources(intI).ConString = ""
-                    StartUp.prf.DataSources(intI).Provider = 0
+                    StartUp.prf.DataSources(intI).Provider = CInt(Provider.ODBCProvider)
                 Else
                     StartUp.prf.DataSources(intI).User = ""
                     StartUp.prf.DataSources(intI).Password = ""
@@ -507,7 +507,7 @@ Friend Class ConfigurationForm
         Dim strPath As String
         Dim strBaseName As String
         Dim strExtension As String
-        Dim udtExtension() As String
+        Dim strExtensions() As String
 
         If Trim(txtTemplateFile.Text) = "" Then Exit Sub
 
@@ -533,10 +533,10 @@ Friend Class ConfigurationForm
                     If cboFileType.SelectedIndex <= 0 Then
                         strExtension = My.Computer.FileSystem.GetFileInfo(Trim(txtTemplateFile.Text)).Extension
                     Else
-                        udtExtension = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
+                        strExtensions = Split(FileConverter.Converters(cboFileType.SelectedIndex - 1).Extension, " ")
                         ' Uses the converter's first extension; an empty first token gives no
                         ' extension.
-                        strExtension = IIf(udtExtension(0) <> "", "." & udtExtension(0), "")
+                        strExtension = IIf(strExtensions(0) <> "", "." & strExtensions(0), "")
                     End If
                     txtReportFile.Text = strPath & "report\" & strBaseName & strExtension
                 End If

@@ -100,7 +100,7 @@ Friend Class DataSourceForm
             If optDSN.Checked Then
                 frm.TestDataSource(txtDSName.Text, txtDSUser.Text, txtDSPassword.Text, "", 0)
             Else
-                frm.TestDataSource(txtDSName.Text, "", "", txtDSConString.Text, CShort(cboDataProvider.SelectedIndex))
+                frm.TestDataSource(txtDSName.Text, "", "", txtDSConString.Text, cboDataProvider.SelectedIndex)
             End If
         End If
     End Sub

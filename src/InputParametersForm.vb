@@ -6,7 +6,7 @@ Partial Friend Class InputParametersForm
     ''' <summary>
     ''' Holds indices 0 to 9, one flag per text box.
     ''' </summary>
-    Dim ValueIsChanged(9) As Boolean
+    Dim ValueIsChanged(PTReport.PrfFile.MaxParametersCount - 1) As Boolean
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -53,7 +53,7 @@ Partial Friend Class InputParametersForm
                 ValueIsChanged(x) = False
             Next x
 
-            For x = prf.Parameters.Count To 9
+            For x = prf.Parameters.Count To PTReport.PrfFile.MaxParametersCount - 1
                 pnlLabel.Controls(x).Visible = False
                 pnlLabel.Controls(x).Enabled = False
 

@@ -276,7 +276,7 @@ Friend Class MainForm
                 e.Cancel = True
                 Exit Sub
             End If
-            RegKey.SaveSettingValue(RegKey.HKEY_CURRENT_USER, strOptionsKey, "WindowState", CType(CInt(Me.WindowState), Object))
+            RegKey.SaveSettingValue(RegKey.HKEY_CURRENT_USER, strOptionsKey, "WindowState", CInt(Me.WindowState))
         Catch ex As Exception
         End Try
     End Sub

@@ -25,7 +25,7 @@ Friend Class OptionsForm
 		Return Nothing
 	End Function
 	
-	Private Sub cboFont_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cboFontName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 		Try
 			' The flag is set only after the font has been built, so a failed font leaves it as it
 			' was.
@@ -92,15 +92,14 @@ Friend Class OptionsForm
                     frm = CType(GetForm("EditForm"), EditForm)
                     If frm IsNot Nothing Then frm.txtEdit.Font = lblFontSample.Font
                     If blnFontNameChanged Then
-                        ' &H80000001 is the Windows HKEY_CURRENT_USER handle, so settings are
-                        ' per-user.
-                        lvl = &H80000001
+                        ' The settings are per-user.
+                        lvl = RegKey.HKEY_CURRENT_USER
                         AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                         Ident = "FontName"
                         RegKey.SaveSettingValue(lvl, AppKey, Ident, lblFontSample.Font.Name)
                     End If
                     If blnFontSizeChanged Then
-                        lvl = &H80000001
+                        lvl = RegKey.HKEY_CURRENT_USER
                         AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                         Ident = "FontSize"
                         ' The size is stored as a whole number of points, rounded the same way
@@ -109,7 +108,7 @@ Friend Class OptionsForm
                     End If
                 End If
                 If blnDefDirectoryChanged Then
-                    lvl = &H80000001
+                    lvl = RegKey.HKEY_CURRENT_USER
                     AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                     Ident = "DefaultDirectory"
                     With txtDefDirectory
@@ -117,7 +116,7 @@ Friend Class OptionsForm
                     End With
                 End If
                 If blnLogEditorChanged Then
-                    lvl = &H80000001
+                    lvl = RegKey.HKEY_CURRENT_USER
                     AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                     Ident = "LogEditor"
                     With txtLogEditor
@@ -167,35 +166,35 @@ Friend Class OptionsForm
                 cboFontSize.Text = CType(frm.txtEdit.Font.SizeInPoints, Short)
                 lblFontSample.Font = frm.txtEdit.Font
             Else
-                lvl = &H80000001
+                lvl = RegKey.HKEY_CURRENT_USER
                 AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                 Ident = "FontName"
                 ' If nothing is stored, the designer font of the sample label is used.
                 sFontName = RegKey.GetSettingString(lvl, AppKey, Ident, lblFontSample.Font.Name)
 
-                lvl = &H80000001
+                lvl = RegKey.HKEY_CURRENT_USER
                 AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
                 Ident = "FontSize"
-                sFontSize = CType(RegKey.GetSettingNumeric(lvl, AppKey, Ident, CType(lblFontSample.Font.SizeInPoints, Short)), Short)
+                sFontSize = RegKey.GetSettingNumeric(lvl, AppKey, Ident, CType(lblFontSample.Font.SizeInPoints, Short))
 
                 lblFontSample.Font = New Font(sFontName, sFontSize)
                 cboFontName.Text = lblFontSample.Font.Name
                 cboFontSize.Text = CType(lblFontSample.Font.SizeInPoints, Short)
             End If
 
-            lvl = &H80000001
+            lvl = RegKey.HKEY_CURRENT_USER
             AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
             Ident = "DefaultDirectory"
             txtDefDirectory.Text = RegKey.GetSettingString(lvl, AppKey, Ident, "")
 
-            lvl = &H80000001
+            lvl = RegKey.HKEY_CURRENT_USER
             AppKey = "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options"
             Ident = "LogEditor"
             txtLogEditor.Text = RegKey.GetSettingString(lvl, AppKey, Ident, "")
 
             ' Handlers are attached only after the controls are filled, so loading saved values
             ' doesn't set the changed flags. Otherwise OK would rewrite every setting.
-            AddHandler cboFontName.TextChanged, AddressOf cboFont_TextChanged
+            AddHandler cboFontName.TextChanged, AddressOf cboFontName_TextChanged
             AddHandler cboFontSize.TextChanged, AddressOf cboFontSize_TextChanged
             AddHandler txtDefDirectory.TextChanged, AddressOf txtDefDirectory_TextChanged
             AddHandler txtLogEditor.TextChanged, AddressOf txtLogEditor_TextChanged

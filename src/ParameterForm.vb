@@ -25,32 +25,32 @@ Friend Class ParameterForm
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        Dim modForm As ConfigurationForm = Owner
+        Dim frm As ConfigurationForm = Owner
         ' A blank or whitespace-only name leaves the dialog open and writes nothing.
         If Trim(txtParaName.Text) = "" Then Exit Sub
         If DataChanged Then
-            If Not modForm Is Nothing Then
+            If Not frm Is Nothing Then
                 If IsAddAction Then
-                    modForm.lstParameter.Items.Add(txtParaName.Text)
-                    modForm.lstParaTitle.Items.Add(txtParaTitle.Text)
-                    modForm.lstParaDefault.Items.Add(txtParaDefault.Text)
+                    frm.lstParameter.Items.Add(txtParaName.Text)
+                    frm.lstParaTitle.Items.Add(txtParaTitle.Text)
+                    frm.lstParaDefault.Items.Add(txtParaDefault.Text)
                     ' Selects the new last row, e.g. with 3 items the index becomes 2.
-                    modForm.lstParameter.SelectedIndex = modForm.lstParameter.Items.Count - 1
+                    frm.lstParameter.SelectedIndex = frm.lstParameter.Items.Count - 1
                 Else
                     ' The three owner lists are parallel and share the index selected in
                     ' lstParameter, so they must stay the same length and order.
-                    modForm.lstParameter.Items(modForm.lstParameter.SelectedIndex) = txtParaName.Text
-                    modForm.lstParaTitle.Items(modForm.lstParameter.SelectedIndex) = txtParaTitle.Text
-                    modForm.lstParaDefault.Items(modForm.lstParameter.SelectedIndex) = txtParaDefault.Text
+                    frm.lstParameter.Items(frm.lstParameter.SelectedIndex) = txtParaName.Text
+                    frm.lstParaTitle.Items(frm.lstParameter.SelectedIndex) = txtParaTitle.Text
+                    frm.lstParaDefault.Items(frm.lstParameter.SelectedIndex) = txtParaDefault.Text
                 End If
-                modForm.ParameterChanged = True
+                frm.ParameterChanged = True
             End If
         End If
         Me.Close()
     End Sub
 
     Private Sub frmParameter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim modForm As ConfigurationForm = Owner
+        Dim frm As ConfigurationForm = Owner
         If IsAddAction Then
             Me.Text = "New Parameter"
             txtParaName.Text = ""
@@ -58,10 +58,10 @@ Friend Class ParameterForm
             txtParaDefault.Text = ""
         Else
             Me.Text = "Edit Parameter"
-            If Not modForm Is Nothing Then
-                txtParaName.Text = CStr(modForm.lstParameter.Items(modForm.lstParameter.SelectedIndex))
-                txtParaTitle.Text = CStr(modForm.lstParaTitle.Items(modForm.lstParameter.SelectedIndex))
-                txtParaDefault.Text = CStr(modForm.lstParaDefault.Items(modForm.lstParameter.SelectedIndex))
+            If Not frm Is Nothing Then
+                txtParaName.Text = CStr(frm.lstParameter.Items(frm.lstParameter.SelectedIndex))
+                txtParaTitle.Text = CStr(frm.lstParaTitle.Items(frm.lstParameter.SelectedIndex))
+                txtParaDefault.Text = CStr(frm.lstParaDefault.Items(frm.lstParameter.SelectedIndex))
             Else
                 Dim msg As String = "Can not find ConfigurationForm"
                 Call ErrBox(msg)

@@ -33,7 +33,7 @@ Friend Class RunForm
             ' Cancelling the parameters dialog leaves every button as it was, so Start can be
             ' pressed again.
             If frmInPar.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
-                flagCancel = True 'Let the button UNload the Form so procedure halted
+                flagCancel = True
             End If
             frmInPar.Dispose()
         End If

@@ -15,8 +15,6 @@ Friend Class TipForm
 
     Private Const TipFileName As String = "ptips.txt"
 
-    Private Const HKEY_CURRENT_USER As Integer = &H80000001
-
     Private CurrentTip As Integer
 
     Private blnLoadTipsAtStartupChanged As Boolean = False
@@ -93,13 +91,13 @@ Friend Class TipForm
     End Sub
 
     Private Sub frmTip_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim blnShowTips As Integer
+        Dim intShowTips As Integer
 
         Try
 
-            blnShowTips = CInt(RegKey.GetSettingNumeric(HKEY_CURRENT_USER, "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options", "ShowTips", 1))
+            intShowTips = RegKey.GetSettingNumeric(RegKey.HKEY_CURRENT_USER, "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options", "ShowTips", 1)
 
-            If blnShowTips <> 0 Then
+            If intShowTips <> 0 Then
                 chkLoadTipsAtStartup.CheckState = System.Windows.Forms.CheckState.Checked
             Else
                 chkLoadTipsAtStartup.CheckState = System.Windows.Forms.CheckState.Unchecked
@@ -130,7 +128,7 @@ Friend Class TipForm
         Try
 
             If blnLoadTipsAtStartupChanged = True Then
-                RegKey.SaveSettingValue(HKEY_CURRENT_USER, "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options", "ShowTips", IIf(chkLoadTipsAtStartup.Checked = True, 1, 0))
+                RegKey.SaveSettingValue(RegKey.HKEY_CURRENT_USER, "SOFTWARE\VelneFen\" & My.Application.Info.ProductName & "\Options", "ShowTips", IIf(chkLoadTipsAtStartup.Checked = True, 1, 0))
             End If
 
         Catch ex As Exception
