@@ -48,41 +48,41 @@ Namespace PTReport
             ' One cell per field. The names are matched to fields by position in the list.
             ReDim Cells(Fields.Count - 1)
             Dim i As Integer
-            Dim nCellCount As Short
+            Dim intCell As Short
             Dim shp As Shape
             Dim shps As Shapes
             ' The list can hold at most 1024 shape names.
-            Dim strCellNames(1023) As String
+            Dim strCellNames(MaxItemsOfListCount - 1) As String
             Try
                 StringPro.SplitList(CellListString, i, strCellNames)
 
-                For nCellCount = 0 To i - 1
-                    Cells(nCellCount).Name = strCellNames(nCellCount)
+                For intCell = 0 To i - 1
+                    Cells(intCell).Name = strCellNames(intCell)
                 Next
 
                 shps = StartUp.prf.Slide.Shapes
-                For nCellCount = 0 To Cells.Count - 1
-                    shp = shps.Item(Cells(nCellCount).Name)
+                For intCell = 0 To Cells.Count - 1
+                    shp = shps.Item(Cells(intCell).Name)
                     If shp Is Nothing Then
-                        Throw New ApplicationException("Can not find the shape """ & Cells(nCellCount).Name & """ in the slide " & StartUp.prf.Slide.SlideIndex & ".")
+                        Throw New ApplicationException("Can not find the shape """ & Cells(intCell).Name & """ in the slide " & StartUp.prf.Slide.SlideIndex & ".")
                     End If
                     If shp.HasTextFrame Then
                         With shp.TextFrame
                             ' The shape's existing text becomes the format, and its colours are
                             ' captured before the text is cleared. This way the template text
                             ' never shows in the output.
-                            Cells(nCellCount).Format = .TextRange.Text
-                            If Cells(nCellCount).Format <> "" Then
-                                If Fields(nCellCount).Type = DataTypes.NumericType Then
+                            Cells(intCell).Format = .TextRange.Text
+                            If Cells(intCell).Format <> "" Then
+                                If Fields(intCell).Type = DataTypes.NumericType Then
                                     ' Colours are only needed for numeric fields, because only
                                     ' those are coloured by sign in FillData.
-                                    Call GetTextRangeColor(.TextRange, Cells(nCellCount).PColor, Cells(nCellCount).NColor, Cells(nCellCount).ZColor)
+                                    Call GetTextRangeColor(.TextRange, Cells(intCell).PColor, Cells(intCell).NColor, Cells(intCell).ZColor)
                                 End If
                                 .TextRange.Text = ""
                             End If
                         End With
                     Else
-                        Throw New ApplicationException("Can not add text in the shape """ & Cells(nCellCount).Name & """.")
+                        Throw New ApplicationException("Can not add text in the shape """ & Cells(intCell).Name & """.")
                     End If
                 Next
             Catch Err As ApplicationException
@@ -247,7 +247,7 @@ Namespace PTReport
                     StartUp.prf.ShowProcessRecords(i + 1 + RecordCount - RecordCountInBuffer, RecordCount, RecordIntervalInLog)
 
                     'Fill values for the fields without groups.
-                    c = GroupString.Count + 1 - 1
+                    c = GroupString.Count
                     ' The last entry in Groups holds the fields that belong to no group, so they
                     ' are written for every record.
                     For j = 0 To Groups(c).Fields.Count - 1
@@ -279,7 +279,7 @@ Namespace PTReport
                         End If
                     Next
                     'Fill values for the fields with groups.
-                    For c = GroupString.Count + 1 - 2 To DataGroupLevel(i) Step -1
+                    For c = GroupString.Count - 1 To DataGroupLevel(i) Step -1
                         ' Only group levels from DataGroupLevel(i) to the innermost level are
                         ' written. Outer levels keep the text already on the slide.
                         For j = 0 To Groups(c).Fields.Count - 1

@@ -1,6 +1,5 @@
 Imports System.Data.SqlClient
 Imports System.IO
-Imports Tools
 Imports PTReportGen.PTReport
 
 Namespace PTReport
@@ -13,7 +12,6 @@ Namespace PTReport
         ''' arrays while parsing.
         ''' </summary>
         Const MaxGroupsCount As Short = 10
-        Const MaxItemsOfListCount As Short = 1024
 
         Private ParsingStatus As ParsingFlags
         Friend FunctionLabel As String ' Function Label
@@ -148,10 +146,9 @@ Namespace PTReport
         End Function
 
         Function GetLineOfSQL(ByRef strSentence As String, ByRef blnCommentFlag As Boolean) As String
-            Dim ch, strLineOfSQLs, strTemp As String
+            Dim ch, strLineOfSQLs As String
             Dim blnIsQuotation As Boolean
             Dim i As Integer
-            Dim blnStartFlag As Boolean = True
 
             GetLineOfSQL = ""
             blnCommentFlag = False  ' Suppose No Comment
@@ -702,7 +699,7 @@ Loop1:
                     trpInstance.ReportType = TableReport.TableReportTypes.VariableReport
                     ' An unset IsCopyRange holds Nothing, not "N", so a variable table copies the
                     ' range by default.
-                    If CStr(IsCopyRange) = "N" Then
+                    If IsCopyRange = "N" Then
                         trpInstance.IsCopyRange = False
                     Else
                         trpInstance.IsCopyRange = True

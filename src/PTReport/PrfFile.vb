@@ -39,7 +39,7 @@ Class PrfFile
 
     Public Const MaxDataSourcesCount As Short = 10
     Public Const MaxParametersCount As Short = 10
-    Private Const WrfFlag = "PPTReport"
+    Private Const PrfFlag = "PPTReport"
     Private Const CurrentVersion = "4.0"
 
     Friend Version As String
@@ -206,7 +206,6 @@ Class PrfFile
         Dim strUser As String = ""
         Dim strPassword As String = ""
         Dim strPasswordKey As String = ""
-        Dim strUserKey As String = ""
         Dim connStringBuilder As DbConnectionStringBuilder
 
         EncryptPasswordInConnection = strConnectionString
@@ -223,7 +222,6 @@ Class PrfFile
                         strPassword = connStringBuilder(strKey)
 
                     Case "user id", "uid"
-                        strUserKey = strKey
                         strUser = connStringBuilder(strKey)
 
                 End Select
@@ -246,7 +244,6 @@ Class PrfFile
         Dim strUser As String = ""
         Dim strPassword As String = ""
         Dim strPasswordKey As String = ""
-        Dim strUserKey As String = ""
         Dim connStringBuilder As DbConnectionStringBuilder
 
         DecryptPasswordInConnection = strConnectionString
@@ -263,7 +260,6 @@ Class PrfFile
                         strPassword = connStringBuilder(strKey)
 
                     Case "user id", "uid"
-                        strUserKey = strKey
                         strUser = connStringBuilder(strKey)
 
                 End Select
@@ -375,7 +371,7 @@ nextLoop:
                 strLine = sr.ReadLine
 
                 intPos = 1
-                If WrfFlag = strGetWordBySymbol(strLine, intPos, False) Then
+                If PrfFlag = strGetWordBySymbol(strLine, intPos, False) Then
                     ReadFlag = True
 
                     If strGetWordBySymbol(strLine, intPos, False).ToUpper = "VERSION" Then
@@ -422,7 +418,7 @@ nextLoop:
                 DataSources(i).User = ""
                 DataSources(i).Password = ""
                 DataSources(i).ConString = ""
-                DataSources(i).Provider = 0
+                DataSources(i).Provider = CInt(Provider.ODBCProvider)
             Next
 
             For i = 0 To MaxParametersCount - 1
@@ -468,7 +464,7 @@ nextLoop:
                                 strField.Substring(0, 4) = "NAME" Then
                                     If Regex.IsMatch(strField.Substring(4), strParamReg) Then
                                         intParam = CInt(strField.Substring(4))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxDataSourcesCount Then
                                             DataSources(intParam - 1).Name = strProperty
                                             If intParam > intDataSrcCnt Then
                                                 intDataSrcCnt = intParam
@@ -480,7 +476,7 @@ nextLoop:
                                     strField.Substring(0, 16) = "CONNECTIONSTRING" Then
                                     If Regex.IsMatch(strField.Substring(16), strParamReg) Then
                                         intParam = CInt(strField.Substring(16))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxDataSourcesCount Then
                                             DataSources(intParam - 1).ConString = strProperty
                                         End If
                                     End If
@@ -490,7 +486,7 @@ nextLoop:
                                 strField.Substring(0, 12) = "DATAPROVIDER" Then
                                     If Regex.IsMatch(strField.Substring(12), strParamReg) Then
                                         intParam = CInt(strField.Substring(12))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxDataSourcesCount Then
                                             Select Case strProperty.ToUpper
                                                 Case "OLEDB"
                                                     DataSources(intParam - 1).Provider = CInt(Provider.OleDB)
@@ -508,7 +504,7 @@ nextLoop:
                                     strField.Substring(0, 4) = "USER" Then
                                     If Regex.IsMatch(strField.Substring(4), strParamReg) Then
                                         intParam = CInt(strField.Substring(4))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxDataSourcesCount Then
                                             DataSources(intParam - 1).User = strProperty
                                         End If
                                     End If
@@ -517,7 +513,7 @@ nextLoop:
                                     strField.Substring(0, 8) = "PASSWORD" Then
                                     If Regex.IsMatch(strField.Substring(8), strParamReg) Then
                                         intParam = CInt(strField.Substring(8))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxDataSourcesCount Then
                                             DataSources(intParam - 1).Password = strProperty
                                         End If
                                     End If
@@ -544,7 +540,7 @@ nextLoop:
                                 strField.Substring(0, 4) = "NAME" Then
                                     If Regex.IsMatch(strField.Substring(4), strParamReg) Then
                                         intParam = CInt(strField.Substring(4))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxParametersCount Then
                                             Parameters(intParam - 1).Name = strProperty
                                             If intParam > intParamerCnt Then
                                                 intParamerCnt = intParam
@@ -556,7 +552,7 @@ nextLoop:
                                 strField.Substring(0, 5) = "TITLE" Then
                                     If Regex.IsMatch(strField.Substring(5), strParamReg) Then
                                         intParam = CInt(strField.Substring(5))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxParametersCount Then
                                             Parameters(intParam - 1).Title = strProperty
                                         End If
                                     End If
@@ -565,7 +561,7 @@ nextLoop:
                                 strField.Substring(0, 7) = "DEFAULT" Then
                                     If Regex.IsMatch(strField.Substring(7), strParamReg) Then
                                         intParam = CInt(strField.Substring(7))
-                                        If intParam >= 1 And intParam <= 10 Then
+                                        If intParam >= 1 And intParam <= MaxParametersCount Then
                                             Parameters(intParam - 1).DefaultValue = strProperty
                                         End If
                                     End If
@@ -614,13 +610,9 @@ nextLoop:
 
     Friend Function ReadText(ByRef sr As System.IO.StreamReader, ByRef txtText As System.Windows.Forms.RichTextBox) As Boolean
         'Read Batch Script from Text Part
-        Dim strScript As String
-
         ReadText = False
 
         Try
-            strScript = ""
-
             txtText.Text = ""
 
             If sr.EndOfStream = False Then
@@ -643,7 +635,7 @@ nextLoop:
 
         Try
 
-            swriter.WriteLine("PPTReport" & " Version " & Version)
+            swriter.WriteLine(PrfFlag & " Version " & Version)
 
             swriter.WriteLine("[Data Source]")
             If EncryptedPassword Then
@@ -865,8 +857,8 @@ nextLoop:
                 My.Computer.FileSystem.DeleteFile(ActualReportFileName)
             End If
 
-            Dim srcUStream As New System.IO.StreamWriter(ActualReportFileName)
-            srcUStream.Close()
+            Dim objStreamWriter As New System.IO.StreamWriter(ActualReportFileName)
+            objStreamWriter.Close()
             WriteLog(LogWriter, "Create the blank report file """ & ActualReportFileName & """.")
         Catch ex As Exception
             Throw New System.Exception("Failed to create the report file """ & ActualReportFileName & """. " & ex.Message)
@@ -994,7 +986,7 @@ nextLoop:
     Friend Sub Run(ByRef srText As System.IO.StreamReader, ByRef txtText As System.Windows.Forms.RichTextBox)
         Dim i As Short
         Dim intConnectCount As Short = 0
-        Dim strPrfFile As String
+        Dim strPrfFolder As String
         Dim strPath As String
 
         If isInWinMode Then
@@ -1005,15 +997,15 @@ nextLoop:
 
         'PrfFileName
         If PrfFileName = "" Then
-            strPrfFile = My.Computer.FileSystem.CurrentDirectory
+            strPrfFolder = My.Computer.FileSystem.CurrentDirectory
         Else
-            strPrfFile = My.Computer.FileSystem.GetParentPath(PrfFileName)
+            strPrfFolder = My.Computer.FileSystem.GetParentPath(PrfFileName)
         End If
 
         Try
             'Log File
             If LogFileName <> "" Then
-                ActualLogFileName = My.Computer.FileSystem.CombinePath(strPrfFile, ReplaceParameters(LogFileName, Parameters))
+                ActualLogFileName = My.Computer.FileSystem.CombinePath(strPrfFolder, ReplaceParameters(LogFileName, Parameters))
             End If
             If LogFileName = "" Or ActualLogFileName = "" Then
                 LogFileName = RemoveExtesionName(PrfFileName) & ".log"
@@ -1053,7 +1045,7 @@ nextLoop:
                 Throw New System.ApplicationException("The template file is not named correctly.")
             Else
                 'Check File Existence
-                ActualTemplateName = My.Computer.FileSystem.CombinePath(strPrfFile, ReplaceParameters(TemplateFileName, Parameters))
+                ActualTemplateName = My.Computer.FileSystem.CombinePath(strPrfFolder, ReplaceParameters(TemplateFileName, Parameters))
                 If Not My.Computer.FileSystem.FileExists(ActualTemplateName) Then
                     Throw New System.ApplicationException("The report template file """ & ActualTemplateName & """ does not exist.")
                 End If
@@ -1061,7 +1053,7 @@ nextLoop:
             If ReportFileName = "" Then
                 Throw New System.ApplicationException("The report file is not named correctly.")
             Else
-                ActualReportFileName = My.Computer.FileSystem.CombinePath(strPrfFile, ReplaceParameters(ReportFileName, Parameters))
+                ActualReportFileName = My.Computer.FileSystem.CombinePath(strPrfFolder, ReplaceParameters(ReportFileName, Parameters))
                 strPath = My.Computer.FileSystem.GetParentPath(ActualReportFileName.Replace("\", "/"))
                 If strPath <> "" Then
                     Try

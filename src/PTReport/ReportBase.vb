@@ -1,5 +1,4 @@
 Imports System.Data.Common
-Imports PTReportGen.PTReport.StringPro
 
 Namespace PTReport
 Public MustInherit Class ReportBase
@@ -24,8 +23,8 @@ Public MustInherit Class ReportBase
 
 #Region "Field Member"
 
-    Friend ReportType As Short = 0             '0 = header/footer
-    Friend FillOrder As Short = 0              '0 = Group, Field, Image; 1=Group, Image, Field
+    Friend ReportType As Short = 0             '0 = variable report, 1 = fixed report
+    Friend FillOrder As Short = 0              '0 = by row, 1 = by column
     Friend CellListString As String = ""
     Friend RangeString As String = ""
     Friend IsCopyRange As Boolean = False
@@ -238,14 +237,14 @@ Public MustInherit Class ReportBase
         End If
 
         ' If no group field changed, only the last partition (the non-group fields) is new.
-        GetGroupLevel = CShort(dataGroups.Count - 1)
+        GetGroupLevel = dataGroups.Count - 1
 
         For k = 0 To dataGroups.Count - 2
             For j = 0 To dataGroups(k).Fields.Count - 1
                 ' A null is compared as the empty string that is stored for it.
                 If Not Object.Equals(IIf(dataReader.IsDBNull(dataGroups(k).Fields(j).Index), "", dataReader.GetValue(dataGroups(k).Fields(j).Index)),
                     FieldValueForGroup(dataGroups(k).Fields(j).Index)) Then
-                    Return CShort(k)
+                    Return k
                 End If
             Next j
         Next k
@@ -265,8 +264,8 @@ Public MustInherit Class ReportBase
 
         DataReader = Nothing
 
-        ReportType = 0
-        FillOrder = 0
+        ReportType = XlsType.ReportType_Var
+        FillOrder = FillOrders.ByRow
         CellListString = ""
         RangeString = ""
         ImageListString = ""
@@ -384,7 +383,7 @@ Public MustInherit Class ReportBase
             ReDim Groups(GroupString.Count)  'Groups(Groups.Count - 1) is for non group fields. 
             ReDim FieldValueForGroup(Fields.Count - 1)
 
-            i = CShort(Fields.Count)
+            i = Fields.Count
             For j = 0 To GroupString.Count - 1  'Counts for Groups() parameter in template.
 
                 SplitList(GroupString(j), intSubStrCount, SubStr)
@@ -405,19 +404,19 @@ Public MustInherit Class ReportBase
 
                 For k = 0 To intSubStrCount - 1
                     If isNumericIndex Then
-                        Groups(j).Fields(k).Index = CShort(CShort(SubStr(k)) - 1)
+                        Groups(j).Fields(k).Index = CShort(SubStr(k)) - 1
                     Else
                         Groups(j).Fields(k).Index = IndexInFields(DataReader, SubStr(k), CompareMethod.Text)
                     End If
                     If Groups(j).Fields(k).Index < 0 Or Groups(j).Fields(k).Index >= Fields.Count Then
                         Throw (New ApplicationException("Syntax error. Failed to parse group " & j + 1 & ". Can not find field """ & SubStr(k) & """."))
                     End If
-                    Groups(j).Fields(k).Name = DataReader.GetName(CInt(Groups(j).Fields(k).Index))
-                    IsGroupField(CInt(Groups(j).Fields(k).Index)) = True
+                    Groups(j).Fields(k).Name = DataReader.GetName(Groups(j).Fields(k).Index)
+                    IsGroupField(Groups(j).Fields(k).Index) = True
                 Next k
                 ' i ends as the number of fields that belong to no group, which sizes the last
                 ' partition.
-                i = CShort(i - Groups(j).Fields.Count)
+                i -= Groups(j).Fields.Count
             Next j
 
             'Partition field of groups
@@ -426,7 +425,7 @@ Public MustInherit Class ReportBase
             For k = 0 To Fields.Count - 1
                 If Not IsGroupField(k) Then
                     Groups(GroupString.Count).Fields(j).Name = DataReader.GetName(k)
-                    Groups(GroupString.Count).Fields(j).Index = CShort(k)
+                    Groups(GroupString.Count).Fields(j).Index = k
                     j = j + 1
                 End If
             Next k
@@ -441,7 +440,7 @@ Public MustInherit Class ReportBase
 
     Protected Sub ParseImageFormat(ByRef strImageFormat As String, ByRef ifImageField As ImageFormatStruct)
         Dim i As Integer
-        Dim strWidth As String
+        Dim strSize As String
         Dim strWord As String
 
         Try
@@ -463,15 +462,15 @@ Public MustInherit Class ReportBase
                         ifImageField.Stretch = True
                     Case Else
                         If Left(strWord, 1) = "W" Then
-                            strWidth = Mid(strWord, 2)
-                            If IsNumeric(strWidth) Then
+                            strSize = Mid(strWord, 2)
+                            If IsNumeric(strSize) Then
                                 ' Sizes are kept in points, as AddPicture takes them.
-                                ifImageField.Width = CSng(strWidth) * 72
+                                ifImageField.Width = CSng(strSize) * 72
                             End If
                         ElseIf Left(strWord, 1) = "H" Then
-                            strWidth = Mid(strWord, 2)
-                            If IsNumeric(strWidth) Then
-                                ifImageField.Height = CSng(strWidth) * 72
+                            strSize = Mid(strWord, 2)
+                            If IsNumeric(strSize) Then
+                                ifImageField.Height = CSng(strSize) * 72
                             End If
                         End If
                 End Select
