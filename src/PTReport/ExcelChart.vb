@@ -116,11 +116,11 @@ Namespace PTReport
 
             'make sure the number of fields is equal to the number of cells.
             ReDim IsGroupField(Fields.Count - 1)
-            Dim IsEntireField As Boolean
+            Dim IsDefaultCell As Boolean
 
             'parse the cell list
             Dim CellCount As Integer
-            Dim CellArr(1023) As String
+            Dim CellArr(MaxItemsOfListCount - 1) As String
             StringPro.SplitList(CellListString, CellCount, CellArr)
             If CellCount = 0 Then Throw New ApplicationException( _
                 "Syntax error. There is a lack of the parameter ""CELL"".")
@@ -133,16 +133,16 @@ Namespace PTReport
             Try
                 'define all cell address by the cell list.
                 For i = 0 To Fields.Count - 1
-                    IsEntireField = True
+                    IsDefaultCell = True
 
                     'if the args less than number of the fields, and the other field position should nerver be inserted.
                     If i < CellCount Then
                         If Not CellArr(i) = "" Then
-                            IsEntireField = False
+                            IsDefaultCell = False
                         End If
                     End If
 
-                    If IsEntireField = False Then
+                    If IsDefaultCell = False Then
                         'get the cell position by the cell string.
                         With worksheet.Range(CellArr(i))
                             Cells(i).Row = .Row
@@ -278,7 +278,7 @@ Namespace PTReport
         ''' </summary>
         Public Overrides Sub ParseGroupRange()
             Dim j As Integer, i As Integer
-            Dim Cell1 As RangeStruct
+            Dim GroupRange As RangeStruct
             Try
                 'these two variables is to determine the insert is processed by the same group range.
                 IsSameInsertRange = True : IsSameCopyRange = True
@@ -342,18 +342,18 @@ Namespace PTReport
                     'else, the grouprange will be the same as the default grouprange.
                     If GroupRangeString(j) <> "" Then
                         With worksheet.Range(GroupRangeString(j))
-                            Cell1.BeginCell.Row = .Row : Cell1.EndCell.Row = Cell1.BeginCell.Row + .Rows.Count - 1
-                            Cell1.BeginCell.Column = .Column : Cell1.EndCell.Column = Cell1.BeginCell.Column + .Columns.Count - 1
+                            GroupRange.BeginCell.Row = .Row : GroupRange.EndCell.Row = GroupRange.BeginCell.Row + .Rows.Count - 1
+                            GroupRange.BeginCell.Column = .Column : GroupRange.EndCell.Column = GroupRange.BeginCell.Column + .Columns.Count - 1
                         End With
                         'Make sure the range is less than the grouprange.
-                        If Cell1.BeginCell.Row > Range(j).BeginCell.Row Or Cell1.BeginCell.Column > Range(j).BeginCell.Column Or _
-                                Cell1.EndCell.Row < Range(j).EndCell.Row Or Cell1.EndCell.Column < Range(j).EndCell.Column Then
+                        If GroupRange.BeginCell.Row > Range(j).BeginCell.Row Or GroupRange.BeginCell.Column > Range(j).BeginCell.Column Or _
+                                GroupRange.EndCell.Row < Range(j).EndCell.Row Or GroupRange.EndCell.Column < Range(j).EndCell.Column Then
                             Throw New ApplicationException("The grouprange of group" & j + 1 & " should be " & _
                                 worksheet.Range(worksheet.Cells(Range(j).BeginCell.Row, Range(j).BeginCell.Column), worksheet.Cells(Range(j).EndCell.Row, Range(j).EndCell.Column)).Address(False, False, Microsoft.Office.Interop.Excel.XlReferenceStyle.xlA1) & ".")
                         End If
 
-                        Range(j).BeginCell.Row = Cell1.BeginCell.Row : Range(j).EndCell.Row = Cell1.EndCell.Row
-                        Range(j).BeginCell.Column = Cell1.BeginCell.Column : Range(j).EndCell.Column = Cell1.EndCell.Column
+                        Range(j).BeginCell.Row = GroupRange.BeginCell.Row : Range(j).EndCell.Row = GroupRange.EndCell.Row
+                        Range(j).BeginCell.Column = GroupRange.BeginCell.Column : Range(j).EndCell.Column = GroupRange.EndCell.Column
                         Range(j).Height = Range(j).EndCell.Row - Range(j).BeginCell.Row + 1
                         Range(j).Width = Range(j).EndCell.Column - Range(j).BeginCell.Column + 1
                     End If
@@ -422,7 +422,7 @@ Namespace PTReport
         Private Sub GetDeaultData(ByVal objRange As RangeStruct)
             Dim HasField As Boolean
             'Get the data in the report range.
-            Dim r As Integer, c As Integer, Cc As Integer = 0
+            Dim r As Integer, c As Integer, DefaultCellCount As Integer = 0
 
             ' When every cell of a single row or column block is a field, there are no constant
             ' cells to keep, so the lists are emptied.
@@ -431,10 +431,10 @@ Namespace PTReport
             ElseIf FillOrder = ReportBase.FillOrders.ByColumns And objRange.Width = 1 And objRange.Height = Fields.Count Then
                 ReDim DefaultCells(-1) : ReDim DefaultCellsValue(-1)
             ElseIf objRange.Height * objRange.Width > 1 Then
-                Dim varReportText As Object = worksheet.Cells(objRange.BeginCell.Row, objRange.BeginCell.Column).Resize(objRange.Height, objRange.Width)
+                Dim objReportRange As Object = worksheet.Cells(objRange.BeginCell.Row, objRange.BeginCell.Column).Resize(objRange.Height, objRange.Width)
                 ' Value of a multi-cell range is a 1-based two-dimensional array, hence r and c
                 ' start at 1.
-                Dim varReportValue As Object = varReportText.Value
+                Dim varReportValue As Object = objReportRange.Value
 
                 ReDim DefaultCells(objRange.Height * objRange.Width - 1)
                 ReDim DefaultCellsValue(objRange.Height * objRange.Width - 1)
@@ -454,19 +454,19 @@ Namespace PTReport
                             Next
 
                             If Not HasField Then
-                                DefaultCellsValue(Cc) = varReportValue(r, c)
-                                DefaultCells(Cc).Row = objRange.BeginCell.Row + r - 1
-                                DefaultCells(Cc).Column = objRange.BeginCell.Column + c - 1
-                                Cc += 1
+                                DefaultCellsValue(DefaultCellCount) = varReportValue(r, c)
+                                DefaultCells(DefaultCellCount).Row = objRange.BeginCell.Row + r - 1
+                                DefaultCells(DefaultCellCount).Column = objRange.BeginCell.Column + c - 1
+                                DefaultCellCount += 1
                             End If
 
                         End If
                     Next
                 Next
 
-                ' With no constants found, Cc is 0 and the bounds 0 To -1 give empty arrays.
-                ReDim Preserve DefaultCells(0 To Cc - 1)
-                ReDim Preserve DefaultCellsValue(0 To Cc - 1)
+                ' With no constants found, DefaultCellCount is 0 and the bounds 0 To -1 give empty arrays.
+                ReDim Preserve DefaultCells(0 To DefaultCellCount - 1)
+                ReDim Preserve DefaultCellsValue(0 To DefaultCellCount - 1)
             End If
         End Sub
 
@@ -527,17 +527,17 @@ Namespace PTReport
         ''' If  gotten record count < chartrange count, then clearing or removing cells/ranges.
         '''</remarks>
         Private Sub AdjustRange()
-            Dim i As Integer, n As Integer, rowCount As Integer
+            Dim lngIncrement As Integer
 
             If FillOrder = ReportBase.FillOrders.ByRows Then
                 If RecordCountInBuffer > RangeCount Then
                     If ReadFinished Then
                         'If it's the last read returns the number of records, 
                         ' the rows which should be inserted is defined by (recordcount - rangecount) * rangeheight. 
-                        rowCount = Range(0).Height * (RecordCountInBuffer - RangeCount)
+                        lngIncrement = Range(0).Height * (RecordCountInBuffer - RangeCount)
                     Else
                         'If it's not the last read, the rows which should be inserted is defined by Recordcount * rangeheight. 
-                        rowCount = Range(0).Height * RecordCountInBuffer
+                        lngIncrement = Range(0).Height * RecordCountInBuffer
                     End If
 
                     If ReportType = ReportTypes.NoneCopy Then
@@ -545,20 +545,20 @@ Namespace PTReport
                         If IsEntireRowOrColumn Then
                             ' Rows are inserted below the first block, so the template block stays
                             ' where it is and everything beneath it shifts down.
-                            worksheet.Range(Range(0).EndCell.Row + 1 & ":" & (Range(0).EndCell.Row + rowCount)).Insert( _
+                            worksheet.Range(Range(0).EndCell.Row + 1 & ":" & (Range(0).EndCell.Row + lngIncrement)).Insert( _
                                     Microsoft.Office.Interop.Excel.XlInsertShiftDirection.xlShiftDown)
                         Else
-                            With worksheet.Cells(Range(0).EndCell.Row + 1, Range(0).BeginCell.Column).Resize(rowCount, Range(n).Width)
+                            With worksheet.Cells(Range(0).EndCell.Row + 1, Range(0).BeginCell.Column).Resize(lngIncrement, Range(0).Width)
                                 .Insert(Microsoft.Office.Interop.Excel.XlInsertShiftDirection.xlShiftDown)
                             End With
                         End If
                     End If
 
                     If IsCopyRange Then
-                        'if the rowCount > 1 to autofill the m column's range.
+                        'if the lngIncrement > 1 to autofill the m column's range.
                         If RecordCountInBuffer > 1 Then
                             With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width)
-                                .AutoFill(worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(rowCount + Range(0).Height, Range(0).Width), Microsoft.Office.Interop.Excel.XlAutoFillType.xlFillCopy)
+                                .AutoFill(worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(lngIncrement + Range(0).Height, Range(0).Width), Microsoft.Office.Interop.Excel.XlAutoFillType.xlFillCopy)
                             End With
                         End If
                     End If
@@ -567,21 +567,21 @@ Namespace PTReport
                     ' zero records one block is kept so that ProcessNoData can decide whether to
                     ' delete it. Example: Height 1, RangeCount 10, 4 records gives 6 rows.
                     If RecordCount = RecordCountInBuffer Then
-                        rowCount = Range(0).Height * (RangeCount - IIf(RecordCountInBuffer = 0, 1, RecordCountInBuffer))
+                        lngIncrement = Range(0).Height * (RangeCount - IIf(RecordCountInBuffer = 0, 1, RecordCountInBuffer))
                     Else
-                        rowCount = Range(0).Height * (RangeCount - RecordCountInBuffer)
+                        lngIncrement = Range(0).Height * (RangeCount - RecordCountInBuffer)
                     End If
 
                     If IsEntireRowOrColumn Then
-                        If rowCount > 0 Then
+                        If lngIncrement > 0 Then
                             ' Deletion starts at the first block, so the kept blocks move up to
-                            ' the original begin row. Example: begin row 5, height 1, rowCount 6
+                            ' the original begin row. Example: begin row 5, height 1, lngIncrement 6
                             ' deletes rows 5:10.
-                            worksheet.Range(Range(0).BeginCell.Row & ":" & Range(0).EndCell.Row + rowCount - Range(0).Height).Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftUp)
+                            worksheet.Range(Range(0).BeginCell.Row & ":" & Range(0).EndCell.Row + lngIncrement - Range(0).Height).Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftUp)
                         End If
                     Else
-                        If rowCount > 0 Then
-                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(rowCount, Range(n).Width)
+                        If lngIncrement > 0 Then
+                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(lngIncrement, Range(0).Width)
                                 .Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftUp)
                             End With
                         End If
@@ -592,49 +592,49 @@ Namespace PTReport
                     If ReadFinished Then
                         'If it's the last read returns the number of records, 
                         ' the column count which should be inserted is defined by (recordcount - rangecount) * rangewidth. 
-                        rowCount = Range(0).Width * (RecordCountInBuffer - RangeCount)
+                        lngIncrement = Range(0).Width * (RecordCountInBuffer - RangeCount)
                     Else
                         'If it's not the last read, the column count which should be inserted is defined by Recordcount * rangewidth. 
-                        rowCount = Range(0).Width * RecordCountInBuffer
+                        lngIncrement = Range(0).Width * RecordCountInBuffer
                     End If
 
                     If ReportType = ReportTypes.NoneCopy Then
                         'to insert new columns after the last column of the first range.
                         If IsEntireRowOrColumn Then
-                            With worksheet.Columns(Range(0).EndCell.Column + 1).Resize(, rowCount)
+                            With worksheet.Columns(Range(0).EndCell.Column + 1).Resize(, lngIncrement)
                                 .Insert(Microsoft.Office.Interop.Excel.XlInsertShiftDirection.xlShiftToRight)
                             End With
                         Else
-                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).EndCell.Column + 1).Resize(Range(n).Height, rowCount)
+                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).EndCell.Column + 1).Resize(Range(0).Height, lngIncrement)
                                 .Insert(Microsoft.Office.Interop.Excel.XlInsertShiftDirection.xlShiftToRight)
                             End With
                         End If
                     End If
 
                     If IsCopyRange Then
-                        'if the rowCount > 1 to autofill the first range.
+                        'if the lngIncrement > 1 to autofill the first range.
                         If RecordCountInBuffer > 1 Then
                             With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width)
-                                .AutoFill(worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width + rowCount), Microsoft.Office.Interop.Excel.XlAutoFillType.xlFillCopy)
+                                .AutoFill(worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width + lngIncrement), Microsoft.Office.Interop.Excel.XlAutoFillType.xlFillCopy)
                             End With
                         End If
                     End If
                 ElseIf ReportType = ReportTypes.NoneCopy AndAlso RecordCountInBuffer < RangeCount Then
                     If RecordCount = RecordCountInBuffer Then
-                        rowCount = Range(0).Width * (RangeCount - IIf(RecordCountInBuffer = 0, 1, RecordCountInBuffer))
+                        lngIncrement = Range(0).Width * (RangeCount - IIf(RecordCountInBuffer = 0, 1, RecordCountInBuffer))
                     Else
-                        rowCount = Range(0).Width * (RangeCount - RecordCountInBuffer)
+                        lngIncrement = Range(0).Width * (RangeCount - RecordCountInBuffer)
                     End If
 
                     If IsEntireRowOrColumn Then
-                        If rowCount > 0 Then
-                            With worksheet.Columns(Range(0).BeginCell.Column).Resize(, rowCount)
+                        If lngIncrement > 0 Then
+                            With worksheet.Columns(Range(0).BeginCell.Column).Resize(, lngIncrement)
                                 .Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftToLeft)
                             End With
                         End If
                     Else
-                        If rowCount > 0 Then
-                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(n).Height, rowCount)
+                        If lngIncrement > 0 Then
+                            With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, lngIncrement)
                                 .Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftToLeft)
                             End With
                         End If
@@ -692,14 +692,13 @@ Namespace PTReport
             If RecordCount = 0 Then
                 If ReportType = ReportTypes.NoneCopy Then
                     If NoDataAction = NoDataActions.DeleteRange Then
-                        Dim i As Integer, n As Integer
                         If FillOrder = ReportBase.FillOrders.ByRows Then
                             If IsEntireRowOrColumn Then
                                 ' Zero records with DeleteRange removes the single block that
                                 ' AdjustRange kept.
                                 worksheet.Range(Range(0).BeginCell.Row & ":" & Range(0).EndCell.Row).Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftUp)
                             Else
-                                With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(n).Height, Range(n).Width)
+                                With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width)
                                     .Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftUp)
                                 End With
                             End If
@@ -707,7 +706,7 @@ Namespace PTReport
                             If IsEntireRowOrColumn Then
                                 worksheet.Range(worksheet.Columns(Range(0).BeginCell.Column).Address & ":" & worksheet.Columns(Range(0).EndCell.Column).Address).Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftToLeft)
                             Else
-                                With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(n).Height, Range(n).Width)
+                                With worksheet.Cells(Range(0).BeginCell.Row, Range(0).BeginCell.Column).Resize(Range(0).Height, Range(0).Width)
                                     .Delete(Microsoft.Office.Interop.Excel.XlDeleteShiftDirection.xlShiftToLeft)
                                 End With
                             End If

@@ -262,7 +262,7 @@ Namespace PTReport
         Public Overrides Sub ParseCellList()
             Dim IsDefaultCell As Boolean
             Dim CellCount As Integer
-            Dim CellString(1023) As String
+            Dim CellString(MaxItemsOfListCount - 1) As String
             Dim i As Integer
             ' Cells gets one entry per field. Blank or missing entries after the first follow the
             ' previous cell: the next column when FillOrder is 0, the next row otherwise. Each
@@ -290,8 +290,7 @@ Namespace PTReport
                                 Throw New ApplicationException("Syntax error. Failed to parse cell '" & CellString(i) & "'.")
                             End If
                         Else
-                            If Me.FillOrder = 0 Then
-                                'FillOrder = "ByRow"
+                            If Me.FillOrder = FillOrders.ByRow Then
                                 Cells(i).Row = Cells(i - 1).Row
                                 Cells(i).Column = Cells(i - 1).Column + 1
                             Else
@@ -367,7 +366,7 @@ Namespace PTReport
                 Else
                     ' A given range must enclose the field cells. By row, an end column of 0
                     ' (whole rows) passes the column test; by column, an end row of 0 does.
-                    If FillOrder = 0 Then
+                    If FillOrder = FillOrders.ByRow Then
                         If beginCell.Row > DefaultRange.BeginCell.Row Or beginCell.Column > DefaultRange.BeginCell.Column _
                         Or endCell.Row < DefaultRange.EndCell.Row Or (endCell.Column <> 0 And endCell.Column < DefaultRange.EndCell.Column) _
                         Then
@@ -393,7 +392,7 @@ Namespace PTReport
 
                     ' Only the extent along the fill direction follows the given range; the other
                     ' axis keeps the field bounding box.
-                    If Me.FillOrder = 0 Then
+                    If Me.FillOrder = FillOrders.ByRow Then
                         DefaultRange.BeginCell.Row = Range(Range.Count - 1).BeginCell.Row
                         DefaultRange.EndCell.Row = Range(Range.Count - 1).EndCell.Row
                         DefaultRange.Height = Range(Range.Count - 1).Height
@@ -410,7 +409,7 @@ Namespace PTReport
                 DefaultGroupRange.EndCell.Column = DefaultRange.EndCell.Column
                 DefaultGroupRange.Height = DefaultRange.Height
                 DefaultGroupRange.Width = DefaultRange.Width
-                If FillOrder = 0 Then
+                If FillOrder = FillOrders.ByRow Then
                     ' By row, a range with no letters, such as "2:4", is taken as whole rows; by
                     ' column, a range with no digits, such as "B:D", is taken as whole columns.
                     ' AdjustRange and ProcessNoData then insert, copy and delete whole rows or
@@ -494,7 +493,7 @@ Namespace PTReport
                         Throw New ApplicationException( _
                         "Syntax error. Failed to parse group range '" & GroupRangeString(i) & "'. ")
                     Else
-                        If FillOrder = 0 Then
+                        If FillOrder = FillOrders.ByRow Then
                             If beginCell.Row > Range(i).BeginCell.Row Or beginCell.Column > Range(i).BeginCell.Column _
                             Or endCell.Row < Range(i).EndCell.Row Or (endCell.Column <> 0 And endCell.Column < Range(i).EndCell.Column) _
                             Then
@@ -521,7 +520,7 @@ Namespace PTReport
                 End If
                 ' A group without a group range keeps the block that its cells make.
                 If Not IsEntireRowOrColumn And GroupRangeString(i) <> "" Then
-                    If FillOrder = 0 Then
+                    If FillOrder = FillOrders.ByRow Then
                         If Not Text.RegularExpressions.Regex.IsMatch(GroupRangeString(i), "[a-zA-Z]") Then
                             IsEntireRowOrColumn = True
                         End If
@@ -534,7 +533,7 @@ Namespace PTReport
                 RangeBeginRow(i) = Range(i).BeginCell.Row
                 RangeBeginColumn(i) = Range(i).BeginCell.Column
             Next i
-            If FillOrder = 0 Then
+            If FillOrder = FillOrders.ByRow Then
                 ' By row, DefaultGroupRange takes its row extent from the outermost group range.
                 DefaultGroupRange.BeginCell.Row = Range(0).BeginCell.Row
                 DefaultGroupRange.EndCell.Row = Range(0).EndCell.Row
@@ -574,7 +573,7 @@ Namespace PTReport
             ' Sizes the sheet to this batch before FillData writes. It inserts and copies the
             ' template block when the batch outgrows RangeCount, and deletes surplus blocks when
             ' it falls short. Insertion and deletion happen only for detail reports.
-            If FillOrder = 0 Then
+            If FillOrder = FillOrders.ByRow Then
                 If RecordCountInBuffer > RangeCount Then
                     If ReadFinished Then
                         ' On the last batch the RangeCount blocks already on the sheet also take
@@ -727,7 +726,7 @@ Namespace PTReport
             ' After the final batch nothing moves, so Range(0) still addresses the block
             ' ProcessNoData works on.
             If ReadFinished Then Return
-            If FillOrder = 0 Then
+            If FillOrder = FillOrders.ByRow Then
                 For i = 0 To Range.Count - 1
                     ' Each range moves past the blocks just filled, so the next batch starts on
                     ' the spare block that AdjustRange left behind. Example: BeginCell.Row 3,
@@ -768,7 +767,7 @@ Namespace PTReport
             If RecordCount = 0 Then
                 If ReportType = ReportBase.ReportTypes.Detail Then
                     If NoDataAction = NoDataActions.DeleteRange Then
-                        If FillOrder = 0 Then
+                        If FillOrder = FillOrders.ByRow Then
                             If IsEntireRowOrColumn Then
                                 Datasheet.Range( _
                                     Range(0).BeginCell.Row & ":" & _
@@ -806,7 +805,7 @@ Namespace PTReport
 
             ' Record i goes i blocks past each field's cell, so with Height 3, record 2 lands 6
             ' rows below Cells(j).
-            If FillOrder = 0 Then
+            If FillOrder = FillOrders.ByRow Then
                 For i = 0 To RecordCountInBuffer - 1
                     ' RecordCount already includes this batch, so this gives the overall record
                     ' number: when a last batch of 50 brings RecordCount to 250, i = 0 reports
