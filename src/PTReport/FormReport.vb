@@ -103,7 +103,7 @@ Namespace PTReport
         Overrides Sub ParseGroupRange()
         End Sub
 
-        Private Sub ParseImageList()
+        Private Overloads Sub ParseImageList()
             Dim ifield As Short
 
             Call MyBase.ParseImageList()

@@ -88,7 +88,7 @@ Friend Class TableReport
         Initialize()
     End Sub
 
-    Friend Sub Initialize()
+    Friend Overloads Sub Initialize()
         MyBase.Initialize()
         '***Property***
         Table = Nothing
@@ -103,9 +103,9 @@ Friend Class TableReport
     'Parse the property "CellList"
     Overrides Sub ParseCellList()
         Dim IsEmpty As Boolean
-        Dim FieldCount As Integer
+        Dim FieldIndex As Integer
         Dim CellCount As Integer
-        Dim CellList(1023) As String
+        Dim CellList(MaxItemsOfListCount - 1) As String
         Dim SyntaxException As Exception
         Dim RowCount As Integer
         Dim ColumnCount As Integer
@@ -124,47 +124,47 @@ Friend Class TableReport
             RowCount = Table.Rows.Count
             ColumnCount = Table.Columns.Count
 
-            For FieldCount = 0 To Fields.Count - 1
+            For FieldIndex = 0 To Fields.Count - 1
                 IsEmpty = True
-                If FieldCount < CellCount Then
-                    If CellList(FieldCount) <> "" Then IsEmpty = False
+                If FieldIndex < CellCount Then
+                    If CellList(FieldIndex) <> "" Then IsEmpty = False
                 End If
                 If IsEmpty = False Then
                     ' Cell positions are 1-based like Table.Cell. The range code uses that to
                     ' treat 0 as "not set yet".
-                    If Not PPTModule.GetCellId(CellList(FieldCount), Cells(FieldCount).Row, Cells(FieldCount).Column) Or _
-                        Cells(FieldCount).Row < 1 Or Cells(FieldCount).Column < 1 Then
-                        Throw New ApplicationException("Syntax error. Failed to parse cell '" & CellList(FieldCount) & "'.")
+                    If Not PPTModule.GetCellId(CellList(FieldIndex), Cells(FieldIndex).Row, Cells(FieldIndex).Column) Or _
+                        Cells(FieldIndex).Row < 1 Or Cells(FieldIndex).Column < 1 Then
+                        Throw New ApplicationException("Syntax error. Failed to parse cell '" & CellList(FieldIndex) & "'.")
                     End If
                 Else
                     If FillOrder = FillOrders.ByRow Then
                         ' An empty entry continues from the previous field: the next column by
                         ' row, the next row by column. Entry 0 can never be empty (checked above),
-                        ' so FieldCount - 1 is never -1 here.
-                        Cells(FieldCount).Row = Cells(FieldCount - 1).Row
-                        Cells(FieldCount).Column = Cells(FieldCount - 1).Column + 1
+                        ' so FieldIndex - 1 is never -1 here.
+                        Cells(FieldIndex).Row = Cells(FieldIndex - 1).Row
+                        Cells(FieldIndex).Column = Cells(FieldIndex - 1).Column + 1
                     Else
-                        Cells(FieldCount).Row = Cells(FieldCount - 1).Row + 1
-                        Cells(FieldCount).Column = Cells(FieldCount - 1).Column
+                        Cells(FieldIndex).Row = Cells(FieldIndex - 1).Row + 1
+                        Cells(FieldIndex).Column = Cells(FieldIndex - 1).Column
                     End If
                 End If
-                IsGroupField(FieldCount) = False
+                IsGroupField(FieldIndex) = False
 
                 ' It is not a valid cell in the table
-                If Cells(FieldCount).Row > RowCount Or Cells(FieldCount).Column > ColumnCount Then
+                If Cells(FieldIndex).Row > RowCount Or Cells(FieldIndex).Column > ColumnCount Then
                     ' Builds an address for a derived cell so the error message can name it.
-                    If CellList(FieldCount) = "" Then CellList(FieldCount) = PPTModule.GetCellAddress(Cells(FieldCount).Row, Cells(FieldCount).Column)
-                    Throw New ApplicationException("The cell '" & CellList(FieldCount) & "' is out of the range of table.")
+                    If CellList(FieldIndex) = "" Then CellList(FieldIndex) = PPTModule.GetCellAddress(Cells(FieldIndex).Row, Cells(FieldIndex).Column)
+                    Throw New ApplicationException("The cell '" & CellList(FieldIndex) & "' is out of the range of table.")
                 End If
 
-                Dim TxtFrm As PowerPoint.TextFrame = Table.Cell(Cells(FieldCount).Row, Cells(FieldCount).Column).Shape.TextFrame
+                Dim TxtFrm As PowerPoint.TextFrame = Table.Cell(Cells(FieldIndex).Row, Cells(FieldIndex).Column).Shape.TextFrame
                 ' The template text of a mapped cell becomes its format. For numeric fields, its
                 ' colours are read before the text is cleared, so the format text never shows in
                 ' the output.
-                Cells(FieldCount).Format = TxtFrm.TextRange.Text
-                If (Cells(FieldCount).Format <> "") Then
-                    If Fields(FieldCount).Type = DataTypes.NumericType Then
-                        PPTModule.GetTextRangeColor(TxtFrm.TextRange, Cells(FieldCount).PColor, Cells(FieldCount).NColor, Cells(FieldCount).ZColor)
+                Cells(FieldIndex).Format = TxtFrm.TextRange.Text
+                If (Cells(FieldIndex).Format <> "") Then
+                    If Fields(FieldIndex).Type = DataTypes.NumericType Then
+                        PPTModule.GetTextRangeColor(TxtFrm.TextRange, Cells(FieldIndex).PColor, Cells(FieldIndex).NColor, Cells(FieldIndex).ZColor)
                     End If
                     ' Clear the cell data in the table
                     TxtFrm.TextRange.Text = ""
@@ -304,7 +304,7 @@ Friend Class TableReport
     Overrides Sub ParseGroupRange()
         Dim Index As Integer
         Dim FieldIndex As Integer
-        Dim GroupRet As RangeStruct
+        Dim ParsedGroupRange As RangeStruct
         IsSameInsertRange = True
 
         DefaultGroupRange.BeginCell.Row = DefaultRange.BeginCell.Row
@@ -373,18 +373,18 @@ Friend Class TableReport
             Range(Index).Width = Range(Index).EndCell.Column - Range(Index).BeginCell.Column + 1
 
             If GroupRangeString(Index) <> "" Then
-                If Not PPTModule.GetRangeCellId(GroupRangeString(Index), GroupRet.BeginCell.Row, GroupRet.BeginCell.Column, _
-                        GroupRet.EndCell.Row, GroupRet.EndCell.Column) Then
+                If Not PPTModule.GetRangeCellId(GroupRangeString(Index), ParsedGroupRange.BeginCell.Row, ParsedGroupRange.BeginCell.Column, _
+                        ParsedGroupRange.EndCell.Row, ParsedGroupRange.EndCell.Column) Then
                     Throw New ApplicationException("Syntax error. Failed to parse grouprange '" & GroupRangeString(Index) & "'.")
                 End If
 
                 If FillOrder = FillOrders.ByRow Then
                     ' An explicit group range must contain the computed one. By row, an end column
                     ' of 0 stands for whole rows.
-                    If GroupRet.BeginCell.Row > Range(Index).BeginCell.Row Or _
-                            GroupRet.BeginCell.Column > Range(Index).BeginCell.Column Or _
-                            GroupRet.EndCell.Row < Range(Index).EndCell.Row Or _
-                            (GroupRet.EndCell.Column <> 0 And GroupRet.EndCell.Column < Range(Index).EndCell.Column) Then
+                    If ParsedGroupRange.BeginCell.Row > Range(Index).BeginCell.Row Or _
+                            ParsedGroupRange.BeginCell.Column > Range(Index).BeginCell.Column Or _
+                            ParsedGroupRange.EndCell.Row < Range(Index).EndCell.Row Or _
+                            (ParsedGroupRange.EndCell.Column <> 0 And ParsedGroupRange.EndCell.Column < Range(Index).EndCell.Column) Then
 
                         'Throw a exception when the grouprange is not defined entire rows or columns rows group
                         Throw New ApplicationException("The grouprange of group" & (Index + 1) & " should be " & _
@@ -393,10 +393,10 @@ Friend Class TableReport
                             PPTModule.GetCellAddress(Range(Index).EndCell.Row, Range(Index).EndCell.Column) & ".")
 
                     End If
-                ElseIf GroupRet.BeginCell.Row > Range(Index).BeginCell.Row Or _
-                            GroupRet.BeginCell.Column > Range(Index).BeginCell.Column Or _
-                            (GroupRet.EndCell.Row <> 0 And GroupRet.EndCell.Row < Range(Index).EndCell.Row) Or _
-                            GroupRet.EndCell.Column < Range(Index).EndCell.Column Then
+                ElseIf ParsedGroupRange.BeginCell.Row > Range(Index).BeginCell.Row Or _
+                            ParsedGroupRange.BeginCell.Column > Range(Index).BeginCell.Column Or _
+                            (ParsedGroupRange.EndCell.Row <> 0 And ParsedGroupRange.EndCell.Row < Range(Index).EndCell.Row) Or _
+                            ParsedGroupRange.EndCell.Column < Range(Index).EndCell.Column Then
 
                     Throw New ApplicationException("The grouprange of group" & (Index + 1) & " should be " & _
                         PPTModule.GetCellAddress(Range(Index).BeginCell.Row, Range(Index).BeginCell.Column) & _
@@ -405,10 +405,10 @@ Friend Class TableReport
 
                 End If
 
-                Range(Index).BeginCell.Row = GroupRet.BeginCell.Row
-                Range(Index).EndCell.Row = GroupRet.EndCell.Row
-                Range(Index).BeginCell.Column = GroupRet.BeginCell.Column
-                Range(Index).EndCell.Column = GroupRet.EndCell.Column
+                Range(Index).BeginCell.Row = ParsedGroupRange.BeginCell.Row
+                Range(Index).EndCell.Row = ParsedGroupRange.EndCell.Row
+                Range(Index).BeginCell.Column = ParsedGroupRange.BeginCell.Column
+                Range(Index).EndCell.Column = ParsedGroupRange.EndCell.Column
                 Range(Index).Height = Range(Index).EndCell.Row - Range(Index).BeginCell.Row + 1
                 Range(Index).Width = Range(Index).EndCell.Column - Range(Index).BeginCell.Column + 1
             End If
@@ -496,12 +496,12 @@ Friend Class TableReport
     Friend Overloads Sub ParsePageBreak()
         ' The level found by ParseGroupRange is saved because the base parse may overwrite it. A
         ' negative result from the base restores the saved level.
-        Dim tmp As Integer = pageBreakGroupLevel
+        Dim savedPageBreakGroupLevel As Integer = pageBreakGroupLevel
 
         MyBase.ParsePageBreak()
 
         If pageBreakGroupLevel < 0 Then
-            pageBreakGroupLevel = tmp
+            pageBreakGroupLevel = savedPageBreakGroupLevel
         End If
         'Validate the pagebreak
         If IsSameInsertRange Then
@@ -509,7 +509,7 @@ Friend Class TableReport
             ' break. Without a record break, rangeCount must cover the records in the buffer.
             If (FillOrder = FillOrders.ByRow And Range(GroupString.Count).Height > 1) Or _
             (FillOrder = FillOrders.ByColumn And Range(GroupString.Count).Width > 1) Then
-                If pageBreakByRecord = 0 Then
+                If pageBreakByRecord = PageBreaks.None Then
                     If rangeCount < recordCountInBuffer Then
                         Throw New ApplicationException("You should add a pagebreak by record or change the value of RANGECOUNT when the length of range is more than 1 " & CStr(IIf(FillOrder = FillOrders.ByRow, "row.", "column.")))
                     End If
@@ -543,8 +543,8 @@ Friend Class TableReport
 
             ' With differing ranges, the break level is forced back to the level derived from the
             ' ranges, and a warning is logged.
-            If pageBreakGroupLevel <> tmp Then
-                pageBreakGroupLevel = tmp
+            If pageBreakGroupLevel <> savedPageBreakGroupLevel Then
+                pageBreakGroupLevel = savedPageBreakGroupLevel
                 prf.WriteLog(prf.LogWriter, "Warning: The value for PAGEBREAK is invalid. And it is changed to ""g"" .", True)
             End If
         End If
@@ -554,7 +554,7 @@ Friend Class TableReport
     Overloads Sub ReadByGroup(ByRef dataReader As System.Data.Common.DbDataReader, ByRef dataGroups() As GroupStruct)
         Dim fieldIndex As Short
         Dim groupIndex As Short
-        Dim groupBeginIndex As Short
+        Dim groupFieldIndex As Short
         Dim groupEndIndex As Short
         Dim recordNumber As Integer
 
@@ -597,10 +597,10 @@ Friend Class TableReport
                 groupEndIndex = dataGroups.Count - 1
                 'Fill the data of the fields of groups
                 For groupIndex = groupEndIndex To DataGroupLevel(recordNumber) Step -1
-                    For groupBeginIndex = 0 To dataGroups(groupIndex).Fields.Count - 1
-                        DataBuffer(recordNumber, dataGroups(groupIndex).Fields(groupBeginIndex).Index) = _
-                            FieldValueForGroup(dataGroups(groupIndex).Fields(groupBeginIndex).Index)
-                    Next groupBeginIndex
+                    For groupFieldIndex = 0 To dataGroups(groupIndex).Fields.Count - 1
+                        DataBuffer(recordNumber, dataGroups(groupIndex).Fields(groupFieldIndex).Index) = _
+                            FieldValueForGroup(dataGroups(groupIndex).Fields(groupFieldIndex).Index)
+                    Next groupFieldIndex
                 Next groupIndex
             Else
                 For fieldIndex = 0 To dataReader.FieldCount - 1
@@ -792,7 +792,7 @@ Friend Class TableReport
         Dim hasPageBreak As Boolean
         Dim hasAddPage As Boolean
         Dim CopyRange(GroupString.Count) As RangeStruct
-        Dim copyGroupRecordCount As Short
+        Dim tableRowOrColumnCount As Short
 
         hasAddPage = False
         hasPageBreak = False
@@ -803,7 +803,7 @@ Friend Class TableReport
                 CopyRange(groupIndex).BeginCell.Row = Range(groupIndex).BeginCell.Row
                 CopyRange(groupIndex).EndCell.Row = Range(groupIndex).EndCell.Row
             Next
-            If PageBreakByGroup > 0 Then
+            If PageBreakByGroup > PageBreaks.None Then
                 If DataGroupLevel(i) <= pageBreakGroupLevel - 1 Then
                     If GroupCounterForPageBreak Mod PageBreakByGroup = 0 Then
 
@@ -811,10 +811,10 @@ Friend Class TableReport
                         ' outermost range and the work moves to the copy made when this page
                         ' began.
                         If GroupCounterForPageBreak > 0 Then
-                            copyGroupRecordCount = Table.Rows.Count
+                            tableRowOrColumnCount = Table.Rows.Count
                             ' The upper bound is read before deleting, since each deletion at the
                             ' fixed index shrinks the table.
-                            For groupIndex = Range(0).EndCell.Row + 1 To copyGroupRecordCount
+                            For groupIndex = Range(0).EndCell.Row + 1 To tableRowOrColumnCount
                                 Table.Rows(Range(0).EndCell.Row + 1).Delete()
                             Next groupIndex
                             GetNextSlideAndTable()
@@ -868,8 +868,8 @@ Friend Class TableReport
                 'Add pagebreak by record
                 If RecordCounterForPageBreak > 0 And RecordCounterForPageBreak = PageBreakByRecord Then
 
-                    copyGroupRecordCount = Table.Rows.Count
-                    For groupIndex = Range(0).EndCell.Row + 1 To copyGroupRecordCount
+                    tableRowOrColumnCount = Table.Rows.Count
+                    For groupIndex = Range(0).EndCell.Row + 1 To tableRowOrColumnCount
                         Table.Rows(Range(0).EndCell.Row + 1).Delete()
                     Next groupIndex
                     GetNextSlideAndTable()
@@ -940,13 +940,13 @@ Friend Class TableReport
                 CopyRange(groupIndex).BeginCell.Column = Range(groupIndex).BeginCell.Column
                 CopyRange(groupIndex).EndCell.Column = Range(groupIndex).EndCell.Column
             Next
-            If PageBreakByGroup > 0 Then
+            If PageBreakByGroup > PageBreaks.None Then
                 If DataGroupLevel(i) <= pageBreakGroupLevel - 1 Then
                     If GroupCounterForPageBreak Mod PageBreakByGroup = 0 Then
 
                         If GroupCounterForPageBreak > 0 Then
-                            copyGroupRecordCount = Table.Columns.Count
-                            For groupIndex = Range(0).EndCell.Column + 1 To copyGroupRecordCount
+                            tableRowOrColumnCount = Table.Columns.Count
+                            For groupIndex = Range(0).EndCell.Column + 1 To tableRowOrColumnCount
                                 Table.Columns(Range(0).EndCell.Column + 1).Delete()
                             Next groupIndex
                             GetNextSlideAndTable()
@@ -995,8 +995,8 @@ Friend Class TableReport
                 'Add pagebreak by record
                 If RecordCounterForPageBreak > 0 And RecordCounterForPageBreak = PageBreakByRecord Then
 
-                    copyGroupRecordCount = Table.Columns.Count
-                    For groupIndex = Range(0).EndCell.Column + 1 To copyGroupRecordCount
+                    tableRowOrColumnCount = Table.Columns.Count
+                    For groupIndex = Range(0).EndCell.Column + 1 To tableRowOrColumnCount
                         Table.Columns(Range(0).EndCell.Column + 1).Delete()
                     Next groupIndex
                     GetNextSlideAndTable()
@@ -1153,9 +1153,7 @@ Friend Class TableReport
                 End If
             Catch ExpAddImage As Exception
                 If prf.LogWriter IsNot Nothing Then
-                    If Not prf.LogWriter Is Nothing Then
-                        prf.WriteErrLog(prf.LogWriter, "Failed to insert the image file " & """" & strImageFileName & """" & ". " & ExpAddImage.Message, "")
-                    End If
+                    prf.WriteErrLog(prf.LogWriter, "Failed to insert the image file " & """" & strImageFileName & """" & ". " & ExpAddImage.Message, "")
                 End If
                 If pptShape IsNot Nothing Then pptShape.TextFrame.TextRange.Text = "#Error"
             End Try
@@ -1352,8 +1350,8 @@ Friend Class TableReport
 
     Private Sub ProcessByRecord()
         Dim RecordIndex As Integer
-        Dim TableColumn As Integer
-        Dim GroupColumn As Short
+        Dim TableRow As Integer
+        Dim GroupIndex As Short
         Dim FieldIndex As Short
 
         'Initialize the log setting
@@ -1377,45 +1375,45 @@ Friend Class TableReport
                 AddOneGroupRange(RecordIndex)
 
                 '**Fill data of recordset
-                GroupColumn = Range.Count - 1
-                For FieldIndex = 0 To Groups(GroupColumn).Fields.Count - 1
-                    If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row <= RangeBeginRow(Range.Count - 1) + Range(Range.Count - 1).Height - 1 Then
-                        ' TableColumn holds a row number here. For a field inside the detail
-                        ' block, it is the template row plus how far the group range has moved.
+                GroupIndex = Range.Count - 1
+                For FieldIndex = 0 To Groups(GroupIndex).Fields.Count - 1
+                    If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row <= RangeBeginRow(Range.Count - 1) + Range(Range.Count - 1).Height - 1 Then
+                        ' For a field inside the detail block, the row is the template row
+                        ' plus how far the group range has moved.
                         ' Example: a field at template row 2 in a range that began at row 2 and
                         ' now begins at row 6 goes to row 6.
-                        TableColumn = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row + Range(GroupColumn).BeginCell.Row - RangeBeginRow(GroupColumn)
+                        TableRow = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row + Range(GroupIndex).BeginCell.Row - RangeBeginRow(GroupIndex)
                     Else
                         ' A field below the detail block also moves by how much the range has
                         ' grown beyond its template height. Example: template range rows 2 to 5
                         ' (Height 4) now spans rows 2 to 7, so a field at row 5 goes to 5 + 0 + 2
                         ' = 7.
-                        TableColumn = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row + Range(GroupColumn).BeginCell.Row - RangeBeginRow(GroupColumn) + Range(GroupColumn).EndCell.Row - Range(GroupColumn).BeginCell.Row + 1 - Range(GroupColumn).Height
+                        TableRow = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row + Range(GroupIndex).BeginCell.Row - RangeBeginRow(GroupIndex) + Range(GroupIndex).EndCell.Row - Range(GroupIndex).BeginCell.Row + 1 - Range(GroupIndex).Height
                     End If
-                    If IsImageField(Groups(GroupColumn).Fields(FieldIndex).Index) Then
-                        AddImageFile(prf.Slide, Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape, DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), ImageFormat(Groups(GroupColumn).Fields(FieldIndex).Index))
+                    If IsImageField(Groups(GroupIndex).Fields(FieldIndex).Index) Then
+                        AddImageFile(prf.Slide, Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape, DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), ImageFormat(Groups(GroupIndex).Fields(FieldIndex).Index))
                     Else
-                        If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format = "" Then
-                            Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                        If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format = "" Then
+                            Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                         Else
                             Dim TxtRg As PowerPoint.TextRange
-                            TxtRg = Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange
-                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
-                               Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
-                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
+                            TxtRg = Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange
+                            If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
+                               Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
+                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format)
                             Else
-                                TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                                TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                             End If
-                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
-                                Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
-                                    Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
+                            If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)) And _
+                                Not (Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor AndAlso _
+                                    Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor) Then
 
-                                If DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) > 0 Then
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor
-                                ElseIf DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) < 0 Then
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor
+                                If DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) > 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor
+                                ElseIf DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) < 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor
                                 Else
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor
                                 End If
                             End If
                             TxtRg = Nothing
@@ -1426,37 +1424,37 @@ Friend Class TableReport
 
                 ' Only groups from this record's level inward are written. These are the groups
                 ' whose values changed, or all groups after a page break reset the level to 0.
-                For GroupColumn = Range.Count - 2 To DataGroupLevel(RecordIndex) Step -1
-                    For FieldIndex = 0 To Groups(GroupColumn).Fields.Count - 1
-                        If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row <= RangeBeginRow(Range.Count - 1) + Range(Range.Count - 1).Height - 1 Then
-                            TableColumn = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row + Range(GroupColumn).BeginCell.Row - RangeBeginRow(GroupColumn)
+                For GroupIndex = Range.Count - 2 To DataGroupLevel(RecordIndex) Step -1
+                    For FieldIndex = 0 To Groups(GroupIndex).Fields.Count - 1
+                        If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row <= RangeBeginRow(Range.Count - 1) + Range(Range.Count - 1).Height - 1 Then
+                            TableRow = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row + Range(GroupIndex).BeginCell.Row - RangeBeginRow(GroupIndex)
                         Else
-                            TableColumn = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row + Range(GroupColumn).BeginCell.Row - RangeBeginRow(GroupColumn) + Range(GroupColumn).EndCell.Row - Range(GroupColumn).BeginCell.Row + 1 - Range(GroupColumn).Height
+                            TableRow = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row + Range(GroupIndex).BeginCell.Row - RangeBeginRow(GroupIndex) + Range(GroupIndex).EndCell.Row - Range(GroupIndex).BeginCell.Row + 1 - Range(GroupIndex).Height
                         End If
-                        If IsImageField(Groups(GroupColumn).Fields(FieldIndex).Index) Then
-                            AddImageFile(prf.Slide, Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape, DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), ImageFormat(Groups(GroupColumn).Fields(FieldIndex).Index))
+                        If IsImageField(Groups(GroupIndex).Fields(FieldIndex).Index) Then
+                            AddImageFile(prf.Slide, Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape, DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), ImageFormat(Groups(GroupIndex).Fields(FieldIndex).Index))
                         Else
-                            If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format = "" Then
-                                Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                            If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format = "" Then
+                                Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                             Else
                                 Dim TxtRg As PowerPoint.TextRange
-                                TxtRg = Table.Cell(TableColumn, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange
-                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
-                                   Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
-                                    TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
+                                TxtRg = Table.Cell(TableRow, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column).Shape.TextFrame.TextRange
+                                If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
+                                   Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
+                                    TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format)
                                 Else
-                                    TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                                    TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                                 End If
-                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
-                                    Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
-                                        Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
+                                If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)) And _
+                                    Not (Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor AndAlso _
+                                        Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor) Then
 
-                                    If DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) > 0 Then
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor
-                                    ElseIf DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) < 0 Then
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor
+                                    If DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) > 0 Then
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor
+                                    ElseIf DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) < 0 Then
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor
                                     Else
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor
                                     End If
                                 End If
                                 TxtRg = Nothing
@@ -1474,33 +1472,33 @@ Friend Class TableReport
                 AddOneGroupRange(RecordIndex)
 
                 '**Fill data of recordset
-                GroupColumn = Range.Count - 1
-                For FieldIndex = 0 To Groups(GroupColumn).Fields.Count - 1
-                    If IsImageField(Groups(GroupColumn).Fields(FieldIndex).Index) Then
-                        AddImageFile(prf.Slide, Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape, DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), ImageFormat(Groups(GroupColumn).Fields(FieldIndex).Index))
+                GroupIndex = Range.Count - 1
+                For FieldIndex = 0 To Groups(GroupIndex).Fields.Count - 1
+                    If IsImageField(Groups(GroupIndex).Fields(FieldIndex).Index) Then
+                        AddImageFile(prf.Slide, Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape, DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), ImageFormat(Groups(GroupIndex).Fields(FieldIndex).Index))
                     Else
-                        If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format = "" Then
-                            Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                        If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format = "" Then
+                            Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                         Else
                             ' The template text, cleared from the cell, is the format, as by row.
                             Dim TxtRg As PowerPoint.TextRange
-                            TxtRg = Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange
-                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
-                               Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
-                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
+                            TxtRg = Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape.TextFrame.TextRange
+                            If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType Or _
+                               Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.DateType Then
+                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format)
                             Else
-                                TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                                TxtRg.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                             End If
-                            If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
-                                Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
-                                    Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
+                            If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)) And _
+                                Not (Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor AndAlso _
+                                    Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor) Then
 
-                                If DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) > 0 Then
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor
-                                ElseIf DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) < 0 Then
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor
+                                If DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) > 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor
+                                ElseIf DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) < 0 Then
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor
                                 Else
-                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor
+                                    TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor
                                 End If
                             End If
                             TxtRg = Nothing
@@ -1508,28 +1506,28 @@ Friend Class TableReport
                     End If
                 Next
 
-                For GroupColumn = Range.Count - 2 To DataGroupLevel(RecordIndex) Step -1
-                    For FieldIndex = 0 To Groups(GroupColumn).Fields.Count - 1
-                        If IsImageField(Groups(GroupColumn).Fields(FieldIndex).Index) Then
-                            AddImageFile(prf.Slide, Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape, DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), ImageFormat(Groups(GroupColumn).Fields(FieldIndex).Index))
+                For GroupIndex = Range.Count - 2 To DataGroupLevel(RecordIndex) Step -1
+                    For FieldIndex = 0 To Groups(GroupIndex).Fields.Count - 1
+                        If IsImageField(Groups(GroupIndex).Fields(FieldIndex).Index) Then
+                            AddImageFile(prf.Slide, Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape, DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), ImageFormat(Groups(GroupIndex).Fields(FieldIndex).Index))
                         Else
-                            If Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format = "" Then
-                                Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)
+                            If Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format = "" Then
+                                Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape.TextFrame.TextRange.Text = DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)
                             Else
                                 Dim TxtRg As PowerPoint.TextRange
-                                TxtRg = Table.Cell(Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Row, Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Column + Range(GroupColumn).BeginCell.Column - RangeBeginColumn(GroupColumn)).Shape.TextFrame.TextRange
-                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index), Cells(Groups(GroupColumn).Fields(FieldIndex).Index).Format)
+                                TxtRg = Table.Cell(Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Row, Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Column + Range(GroupIndex).BeginCell.Column - RangeBeginColumn(GroupIndex)).Shape.TextFrame.TextRange
+                                TxtRg.Text = Format(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index), Cells(Groups(GroupIndex).Fields(FieldIndex).Index).Format)
 
-                                If Fields(Groups(GroupColumn).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index)) And _
-                                    Not (Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor AndAlso _
-                                    Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor) Then
+                                If Fields(Groups(GroupIndex).Fields(FieldIndex).Index).Type = DataTypes.NumericType And IsNumeric(DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index)) And _
+                                    Not (Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor AndAlso _
+                                    Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor) Then
 
-                                    If DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) > 0 Then
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).PColor
-                                    ElseIf DataBuffer(RecordIndex, Groups(GroupColumn).Fields(FieldIndex).Index) < 0 Then
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).NColor
+                                    If DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) > 0 Then
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).PColor
+                                    ElseIf DataBuffer(RecordIndex, Groups(GroupIndex).Fields(FieldIndex).Index) < 0 Then
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).NColor
                                     Else
-                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupColumn).Fields(FieldIndex).Index).ZColor
+                                        TxtRg.Font.Color.RGB = Cells(Groups(GroupIndex).Fields(FieldIndex).Index).ZColor
                                     End If
                                 End If
                                 TxtRg = Nothing
