@@ -692,15 +692,15 @@ Friend Class TableReport
                 Next
             ElseIf recordCountInBuffer < rangeCount Then
                 Dim rowNumber As Integer
-                Dim rowToCopy As Integer
+                Dim rowToDelete As Integer
                 If RecordCount = recordCountInBuffer Then
                     ' On the first buffer with no records, one range is kept. ProcessNoData can
                     ' then delete exactly one range when NoDataAction is DeleteRange.
-                    rowToCopy = Range(0).Height * (rangeCount - IIf(recordCountInBuffer = 0, 1, recordCountInBuffer))
+                    rowToDelete = Range(0).Height * (rangeCount - IIf(recordCountInBuffer = 0, 1, recordCountInBuffer))
                 Else
-                    rowToCopy = Range(0).Height * (rangeCount - recordCountInBuffer)
+                    rowToDelete = Range(0).Height * (rangeCount - recordCountInBuffer)
                 End If
-                For rowNumber = 1 To rowToCopy
+                For rowNumber = 1 To rowToDelete
                     ' Always deletes at the begin row, because the rows after it move up.
                     Table.Rows(Range(0).BeginCell.Row).Delete()
                 Next rowNumber
@@ -742,13 +742,13 @@ Friend Class TableReport
                 Next
             ElseIf recordCountInBuffer < rangeCount Then
                 Dim columnNumber As Integer
-                Dim columnToCopy As Integer
+                Dim columnToDelete As Integer
                 If RecordCount = recordCountInBuffer Then
-                    columnToCopy = Range(0).Width * (rangeCount - IIf(recordCountInBuffer = 0, 1, recordCountInBuffer))
+                    columnToDelete = Range(0).Width * (rangeCount - IIf(recordCountInBuffer = 0, 1, recordCountInBuffer))
                 Else
-                    columnToCopy = Range(0).Width * (rangeCount - recordCountInBuffer)
+                    columnToDelete = Range(0).Width * (rangeCount - recordCountInBuffer)
                 End If
-                For columnNumber = 1 To columnToCopy
+                For columnNumber = 1 To columnToDelete
                     Table.Columns(Range(0).BeginCell.Column).Delete()
                 Next columnNumber
             End If
