@@ -71,7 +71,7 @@ Friend Class TableReport
     ''' <summary>
     ''' Records placed on the current page, at most PageBreakByRecord when a record break is set.
     ''' </summary>
-    Private RecordCountInPage As Integer    '(l)  The number of records in the current page
+    Private RecordCountInPage As Integer    '(1)  The number of records in the current page
 
 
     Friend Enum TableReportTypes
@@ -386,7 +386,6 @@ Friend Class TableReport
                             ParsedGroupRange.EndCell.Row < Range(Index).EndCell.Row Or _
                             (ParsedGroupRange.EndCell.Column <> 0 And ParsedGroupRange.EndCell.Column < Range(Index).EndCell.Column) Then
 
-                        'Throw a exception when the grouprange is not defined entire rows or columns rows group
                         Throw New ApplicationException("The grouprange of group" & (Index + 1) & " should be " & _
                             PPTModule.GetCellAddress(Range(Index).BeginCell.Row, Range(Index).BeginCell.Column) & _
                             ":" & _
